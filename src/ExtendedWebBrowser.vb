@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports System.Security.Permissions
 <System.Runtime.InteropServices.ComVisible(False)>
 Public Class ExtendedWebBrowser
-    Inherits WebBrowser
+    Inherits System.Windows.Forms.WebBrowser
     ' Class to improve the functionality of the standard .NET WebBrowser control.
 
     Private Const WM_PARENTNOTIFY As Integer = &H210

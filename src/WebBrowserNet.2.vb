@@ -24,25 +24,25 @@ Partial Public Class WebBrowserNet
     ''' Each of these wrappers raises its event inside an empty Catch, so an exception thrown by a
     ''' host handler is dropped here and never reaches the browser code that fired the event.
     ''' </summary>
-    Sub FocusOnCtrl(ByVal sender As String)
+    Sub OnFocusOnCtrl(ByVal sender As String) Implements __IControlEvents.FocusOnCtrl
         Try
             RaiseEvent FocusOnCtrl(sender)
         Catch ex As Exception
         End Try
     End Sub
-    Sub PageLoaded()
+    Sub OnPageLoaded() Implements __IControlEvents.PageLoaded
         Try
             RaiseEvent PageLoaded()
         Catch ex As Exception
         End Try
     End Sub
-    Sub InvalidSiteConfiance(msg As String)
+    Sub OnInvalidSiteConfiance(msg As String) Implements __IControlEvents.InvalidSiteConfiance
         Try
             RaiseEvent InvalidSiteConfiance(msg)
         Catch ex As Exception
         End Try
     End Sub
-    Sub ClickFocus(Context As String, Focus As String)
+    Sub OnClickFocus(Context As String, Focus As String) Implements __IControlEvents.ClickFocus
         Try
             RaiseEvent ClickFocus(Context, Focus)
         Catch ex As Exception
@@ -52,31 +52,31 @@ Partial Public Class WebBrowserNet
     ''' Focus is passed ByRef, so changes a handler makes to the GanttData reference come back to
     ''' the caller.
     ''' </summary>
-    Sub TaskUpdated(Context As String, ByRef Focus As GanttData)
+    Sub OnTaskUpdated(Context As String, ByRef Focus As GanttData) Implements __IControlEvents.TaskUpdated
         Try
             RaiseEvent TaskUpdated(Context, Focus)
         Catch ex As Exception
         End Try
     End Sub
-    Sub TaskDblClick(Context As String, ByRef Focus As GanttData)
+    Sub OnTaskDblClick(Context As String, ByRef Focus As GanttData) Implements __IControlEvents.TaskDblClick
         Try
             RaiseEvent TaskDblClick(Context, Focus)
         Catch ex As Exception
         End Try
     End Sub
-    Sub IsBusy(Busy As Boolean)
+    Sub OnIsBusy(Busy As Boolean) Implements __IControlEvents.IsBusy
         Try
             RaiseEvent IsBusy(Busy)
         Catch ex As Exception
         End Try
     End Sub
-    Sub BodyDblClick(InnertText As String, InnertHTML As String, IDElement As String, TagElement As String, IDParent As String, TagParent As String, SelectedText As String)
+    Sub OnBodyDblClick(InnertText As String, InnertHTML As String, IDElement As String, TagElement As String, IDParent As String, TagParent As String, SelectedText As String) Implements __IControlEvents.BodyDblClick
         Try
             RaiseEvent BodyDblClick(InnertText, InnertHTML, IDElement, TagElement, IDParent, TagParent, SelectedText)
         Catch ex As Exception
         End Try
     End Sub
-    Sub BodyMouseUp(SelectedText As String)
+    Sub OnBodyMouseUp(SelectedText As String) Implements __IControlEvents.BodyMouseUp
         Try
             RaiseEvent BodyMouseUp(SelectedText)
         Catch ex As Exception
@@ -86,13 +86,13 @@ Partial Public Class WebBrowserNet
     ''' Cancel is ByRef, so a host handler can set it and the caller sees the new value. If the
     ''' handler throws, Cancel keeps whatever value it held at that moment.
     ''' </summary>
-    Sub ButtonDirectClick(Ordre As String, ValeurCapture As String, ByRef Cancel As Boolean, BigRetMsg As String)
+    Sub OnButtonDirectClick(Ordre As String, ValeurCapture As String, ByRef Cancel As Boolean, BigRetMsg As String) Implements __IControlEvents.ButtonDirectClick
         Try
             RaiseEvent ButtonDirectClick(Ordre, ValeurCapture, Cancel, BigRetMsg)
         Catch ex As Exception
         End Try
     End Sub
-    Sub CheckEmulation(IEVersion As String, Emulation As String, Result As String)
+    Sub OnCheckEmulation(IEVersion As String, Emulation As String, Result As String) Implements __IControlEvents.CheckEmulation
         Try
             ' And evaluates both sides, so an IEVersion whose text after its first character is
             ' not an integer throws, and no CheckEmulation event is raised even when Result is not

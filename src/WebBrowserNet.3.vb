@@ -93,7 +93,7 @@ Partial Public Class WebBrowserNet
         AddHandler TheBrowser.Document.Body.KeyPress, New HtmlElementEventHandler(AddressOf Me.Browser_KeyPress)
         AddHandler TheBrowser.Document.Body.KeyDown, New HtmlElementEventHandler(AddressOf Me.Browser_KeyDown)
 
-        Call PageLoaded()
+        Call OnPageLoaded()
 
         ToogleWaitLabel(False)
 
@@ -202,17 +202,17 @@ Partial Public Class WebBrowserNet
                                     SetVersionInRegistry(EmulVal, CurProcess.ProcessName, AllBrowserVersions(BrVersion), BrVersion, "OK")
                                 Else
                                     ' Le navigateur à sa propre version, on revient donc sur l'emulation auto.
-                                    CheckEmulation(BrVersion, AskedVersion, "IMPOSSIBLE")
+                                    OnCheckEmulation(BrVersion, AskedVersion, "IMPOSSIBLE")
                                 End If
                             Else
-                                CheckEmulation(BrVersion, AskedVersion, "NOTUPDATED")
+                                OnCheckEmulation(BrVersion, AskedVersion, "NOTUPDATED")
                             End If
                         Else
                             If AllBrowserVersions.ContainsKey(BrVersion) Then
                                 SetVersionInRegistry(EmulVal, CurProcess.ProcessName, AllBrowserVersions(BrVersion), BrVersion, "OK")
                             Else
                                 ' Le navigateur à sa propre version, on revient donc sur l'emulation auto.
-                                CheckEmulation(BrVersion, AskedVersion, "IMPOSSIBLE")
+                                OnCheckEmulation(BrVersion, AskedVersion, "IMPOSSIBLE")
                             End If
                         End If
                     Else
@@ -235,7 +235,7 @@ Partial Public Class WebBrowserNet
                         End If
                     End If
                 Else
-                    CheckEmulation(BrVersion, "No Key", "Invalid access to Registry.")
+                    OnCheckEmulation(BrVersion, "No Key", "Invalid access to Registry.")
                 End If
             Else
                 ' Le navigateur a déjà été créé avant la selection de l'emulation
@@ -251,11 +251,11 @@ Partial Public Class WebBrowserNet
             ' The value is a DWORD named after the process executable, e.g. "app.exe".
             valkey.SetValue(String.Format("{0}.exe", ProcessName), ValueToSet, Microsoft.Win32.RegistryValueKind.DWord)
             ' The label passed on is the raw value, e.g. "V11001", not the major version.
-            CheckEmulation(IEVersion, String.Format("V{0}", ValueToSet), result)
+            OnCheckEmulation(IEVersion, String.Format("V{0}", ValueToSet), result)
         Catch ex As Exception
             ' A write failure is reported through CheckEmulation with the exception message, and
             ' True is still returned.
-            CheckEmulation(IEVersion, String.Format("V{0}", ValueToSet), ex.Message)
+            OnCheckEmulation(IEVersion, String.Format("V{0}", ValueToSet), ex.Message)
         End Try
 
         Return (True)
@@ -264,9 +264,9 @@ Partial Public Class WebBrowserNet
         Try
             ' Writes the value exactly as SetVersionInRegistry does.
             valkey.SetValue(String.Format("{0}.exe", ProcessName), ValueToSet, Microsoft.Win32.RegistryValueKind.DWord)
-            CheckEmulation(IEVersion, String.Format("V{0}", ValueToSet), result)
+            OnCheckEmulation(IEVersion, String.Format("V{0}", ValueToSet), result)
         Catch ex As Exception
-            CheckEmulation(IEVersion, String.Format("V{0}", ValueToSet), ex.Message)
+            OnCheckEmulation(IEVersion, String.Format("V{0}", ValueToSet), ex.Message)
         End Try
 
         Return (True)
@@ -301,7 +301,7 @@ Partial Public Class WebBrowserNet
                 TheCommand = "NOEDIT"
             End If
 
-            Call ButtonDirectClick(TheCommand, Pattern, IsComment, BigRetMsg)
+            Call OnButtonDirectClick(TheCommand, Pattern, IsComment, BigRetMsg)
 
             If IsComment = True Then
                 Return
@@ -312,7 +312,7 @@ Partial Public Class WebBrowserNet
             BigRetMsg = ex.Message
             ' On failure, ButtonDirectClick is called again with the exception message in
             ' BigRetMsg so the error is reported.
-            Call ButtonDirectClick(TheCommand, Pattern, IsComment, BigRetMsg)
+            Call OnButtonDirectClick(TheCommand, Pattern, IsComment, BigRetMsg)
 
             Return
         End Try
@@ -454,7 +454,7 @@ Partial Public Class WebBrowserNet
         ' list is cancelled, and the cursor reset here because the page will never complete.
         If CType(sender, ExtendedWebBrowser).HistoryIsHTML = False Then
             If siteConfiance.IsConfiance(e.Url.AbsoluteUri, ConverString, AddressOf Me.BuildUrl) = False Then
-                Me.InvalidSiteConfiance(ConverString)
+                Me.OnInvalidSiteConfiance(ConverString)
                 Me.Cursor = Cursors.Default
 
                 e.Cancel = True
@@ -474,11 +474,11 @@ Partial Public Class WebBrowserNet
     End Sub
 
     Private Sub bt_add_Enter(sender As Object, e As EventArgs) Handles bt_add.Enter
-        Me.FocusOnCtrl("ADD")
+        Me.OnFocusOnCtrl("ADD")
     End Sub
 
     Private Sub chx_JavaNewTab_Enter(sender As Object, e As EventArgs)
-        Me.FocusOnCtrl("CHXNEWTAB")
+        Me.OnFocusOnCtrl("CHXNEWTAB")
     End Sub
 
 
@@ -558,17 +558,17 @@ Partial Public Class WebBrowserNet
 
         End Try
 
-        Me.FocusOnCtrl("URL")
+        Me.OnFocusOnCtrl("URL")
 
         Me.Focus()
     End Sub
 
     Private Sub bt_Refresh_Enter(sender As Object, e As EventArgs) Handles bt_Refresh.Enter
-        Me.FocusOnCtrl("REFRESH")
+        Me.OnFocusOnCtrl("REFRESH")
     End Sub
 
     Private Sub WebBrowserNet_Enter(sender As Object, e As EventArgs) Handles Me.Enter
-        Me.FocusOnCtrl("WebBrowserNet")
+        Me.OnFocusOnCtrl("WebBrowserNet")
         Me.tb_Url.Focus()
     End Sub
 
@@ -885,7 +885,7 @@ Partial Public Class WebBrowserNet
             clipBoardTxt = Clipboard.GetText
             System.Windows.Forms.Clipboard.SetDataObject(clipObj)
 
-            Me.BodyDblClick(InnerText, inHtml, TheId, tagName, pId, pTagName, clipBoardTxt)
+            Me.OnBodyDblClick(InnerText, inHtml, TheId, tagName, pId, pTagName, clipBoardTxt)
 
             Return (True)
         End If

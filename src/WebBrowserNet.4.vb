@@ -73,6 +73,16 @@ Partial Public Class WebBrowserNet
         TheTimerDblClick.Start()
     End Sub
 
+    ''' <summary>
+    ''' Body "onmouseup" handler: hands the host the page's current selection.
+    ''' </summary>
+    Private Sub b(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim SelectedText As String = ""
+        Dim BigRetMsg As String = ""
+        ButtonCommand("COPY", SelectedText, BigRetMsg)
+        OnBodyMouseUp(SelectedText)
+    End Sub
+
     Public Sub DlgBrowser_NewWindow3(ByRef ppDisp As Object, ByRef Cancel As Boolean, ByVal dwFlags As UInteger, ByVal bstrUrlContext As String, ByVal bstrUrl As String)
         ' The popup window is always cancelled. Its URL opens in a new tab only when _JavaNewTab
         ' is set, and otherwise it is dropped. FromExternal is False, so no trusted-site entry is
@@ -536,6 +546,18 @@ Partial Public Class WebBrowserNet
         Return tabControl_webBrowsers.SelectedIndex + 1
 
     End Function
+
+    ''' <summary>
+    ''' Navigates the browser of the selected tab; an MHT page is shown through its TmpFile copy.
+    ''' </summary>
+    Private Sub Browse(ByVal url As String)
+        Dim web As ExtendedWebBrowser = Nothing
+        Dim BigRetMsg As String = ""
+        If GetCurrentBrowser(web, BigRetMsg) Then
+            If web.IsMHT Then url = web.TmpFile
+            web.Navigate(url)
+        End If
+    End Sub
 
     Public Function GetActiveDOM() As String
         Dim errorMsg As String = ""

@@ -34,7 +34,7 @@ Partial Public Class WebBrowserNet
 
         Try
             'Cancel any Wait For Document Complete
-            FocusOnCtrl(String.Format("DIRECTCOMMAND|{0}", Ordre))
+            OnFocusOnCtrl(String.Format("DIRECTCOMMAND|{0}", Ordre))
 
             ActiveWebBrowser = Nothing
             motif = ""
@@ -449,7 +449,7 @@ Partial Public Class WebBrowserNet
         End If
         ' IsBusy runs even when _ShowSablier is False, so the busy state follows Show whether or
         ' not a picture is displayed.
-        IsBusy(Show)
+        OnIsBusy(Show)
         Return True
     End Function
 
@@ -461,7 +461,7 @@ Partial Public Class WebBrowserNet
             ' objs is late-bound, so the member names must exist at run time. Only a String focus
             ' is handled, and any error is swallowed.
             If TypeOf (objs.focus) Is String Then
-                ClickFocus(objs.context, objs.focus)
+                OnClickFocus(objs.context, objs.focus)
                 ' The result is copied back into objs after ClickFocus runs.
                 objs.RetClickFocus = _RetClickFocus
 
@@ -498,9 +498,9 @@ Partial Public Class WebBrowserNet
         TaskTask.focus = objs.focus.focus
         TaskTask.parent = objs.focus.parent
 
-        TaskUpdated(objs.context, TaskTask)
+        OnTaskUpdated(objs.context, TaskTask)
         ' ClickFocus receives the string form of the task, not the object.
-        ClickFocus(objs.context, TaskTask.ToString)
+        OnClickFocus(objs.context, TaskTask.ToString)
 
     End Sub
 

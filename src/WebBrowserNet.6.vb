@@ -45,7 +45,7 @@ Partial Public Class WebBrowserNet
             .focus = objs.focus.focus
             .parent = objs.focus.parent
         End With
-        Call TaskDblClick(objs.context, MyGanttData)
+        Call OnTaskDblClick(objs.context, MyGanttData)
     End Sub
 #End Region
 
@@ -434,7 +434,7 @@ Partial Public Class WebBrowserNet
         ' focus in the box after the message is shown.
         SiteConf = (siteConfiance.IsConfiance(TheResultUrl, RetMsg, AddressOf BuildUrl) = False)
         If SiteConf Then
-            InvalidSiteConfiance(RetMsg)
+            OnInvalidSiteConfiance(RetMsg)
             Cursor = Cursors.Default
             e.Cancel = SiteConf
         Else
@@ -447,24 +447,24 @@ Partial Public Class WebBrowserNet
     End Sub
 
     Private Sub TheBrowser_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
-        FocusOnCtrl("BROWSER")
+        OnFocusOnCtrl("BROWSER")
     End Sub
     Private Sub bt_Param_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles bt_Param.Enter
-        FocusOnCtrl("PARAM")
+        OnFocusOnCtrl("PARAM")
     End Sub
     Private Sub bt_chxNewTab_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles bt_chxNewTab.Enter
-        FocusOnCtrl("CHXNEWTAB")
+        OnFocusOnCtrl("CHXNEWTAB")
     End Sub
     Private Sub bt_DeleteTab_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles bt_DeleteTab.Enter
-        FocusOnCtrl("DELETE")
+        OnFocusOnCtrl("DELETE")
     End Sub
 
     Private Sub bt_Back_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles bt_Back.Enter
-        FocusOnCtrl("BACK")
+        OnFocusOnCtrl("BACK")
     End Sub
 
     Private Sub bt_Forward_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles bt_Forward.Enter
-        FocusOnCtrl("FORWARD")
+        OnFocusOnCtrl("FORWARD")
     End Sub
 #End Region
 
