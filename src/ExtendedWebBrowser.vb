@@ -31,6 +31,20 @@ Public Class ExtendedWebBrowser
     End Property
 
     ''' <summary>
+    ''' Raised when a script of the page opens a new window (the native browser's NewWindow3).
+    ''' </summary>
+    Public Event NewWindow3 As SHDocVw.DWebBrowserEvents2_NewWindow3EventHandler
+
+    Protected Overrides Sub AttachInterfaces(nativeActiveXObject As Object)
+        MyBase.AttachInterfaces(nativeActiveXObject)
+        AddHandler DirectCast(nativeActiveXObject, SHDocVw.WebBrowser).NewWindow3, AddressOf OnNewWindow3
+    End Sub
+
+    Private Sub OnNewWindow3(ByRef ppDisp As Object, ByRef Cancel As Boolean, ByVal dwFlags As UInteger, ByVal bstrUrlContext As String, ByVal bstrUrl As String)
+        RaiseEvent NewWindow3(ppDisp, Cancel, dwFlags, bstrUrlContext, bstrUrl)
+    End Sub
+
+    ''' <summary>
     ''' Appends info and makes it current, unless its content equals the current entry's, ignoring
     ''' case. Entries after the current one are kept, so the new one lands after them. Nothing info
     ''' adds nothing but still returns True; any exception returns False.

@@ -482,14 +482,14 @@ Partial Public Class WebBrowserNet
                     tabControl_webBrowsers.Size = New System.Drawing.Size(Me.Size.Width, tabControl_webBrowsers.Size.Height)
                     tabControl_webBrowsers.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                                     Or (System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)), System.Windows.Forms.AnchorStyles)
-                    tabControl_webBrowsers.Appearance = TabAppearance.FlatButtons
+                    tabControl_webBrowsers.Appearance = TabAppearance.Buttons
                 Case browserTabStyle.FlatButton
                     tabControl_webBrowsers.Anchor = System.Windows.Forms.AnchorStyles.None
                     tabControl_webBrowsers.Location = New Point(_BrowserTab_PositionLeft, tabControl_webBrowsers.Location.Y)
                     tabControl_webBrowsers.Size = New System.Drawing.Size(Me.Size.Width, tabControl_webBrowsers.Size.Height)
                     tabControl_webBrowsers.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                                     Or (System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)), System.Windows.Forms.AnchorStyles)
-                    tabControl_webBrowsers.Appearance = TabAppearance.Buttons
+                    tabControl_webBrowsers.Appearance = TabAppearance.FlatButtons
                 ' Unknown styles fall back to the Normal appearance and width, but without the
                 ' 2-pixel shift.
                 Case Else

@@ -439,10 +439,11 @@ Partial Public Class WebBrowserNet
                 _MaxTab = ActualMaxTab
             End If
 
-            ' The site list and the trust flag are saved whatever way the dialog was closed,
+            ' The site list, the trust flag and the script-error flag are saved whatever way the dialog was closed,
             ' because the ShowDialog result is not checked.
             siteConfiance.SaveConfianceString(ctrl.tb_SiteList.Text, BigRetMsg)
             siteConfiance.EnableSiteConfiance = ctrl.chk_SiteConfiance.Checked
+            SetDebugState(ctrl.chk_ShowError.Checked)
         End Using
     End Sub
 
@@ -677,6 +678,8 @@ Partial Public Class WebBrowserNet
 
 
             AddHandler theBrowser.GotFocus, New System.EventHandler(AddressOf TheBrowser_GotFocus)
+
+            AddHandler theBrowser.NewWindow3, AddressOf DlgBrowser_NewWindow3
 
 
             AddHandler theBrowser.PreviewKeyDown, New System.Windows.Forms.PreviewKeyDownEventHandler(AddressOf TheBrowser_PreviewKeyDown)

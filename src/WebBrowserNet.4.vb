@@ -539,8 +539,8 @@ Partial Public Class WebBrowserNet
         End If
 
         If FromExternal Then
-            ' Only externally requested URLs are registered with _siteConfiance.
-            _siteConfiance.AddConfiance(url, msgerror, AddressOf BuildUrl)
+            ' Only externally requested URLs are registered with siteConfiance.
+            siteConfiance.AddConfiance(url, msgerror, AddressOf BuildUrl)
         End If
         ' The 1-based selected index is returned even when no browser was found.
         Return tabControl_webBrowsers.SelectedIndex + 1

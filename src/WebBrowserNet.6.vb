@@ -438,9 +438,7 @@ Partial Public Class WebBrowserNet
             Cursor = Cursors.Default
             e.Cancel = SiteConf
         Else
-            ' Here the selected index is passed as it stands, while the refresh handler passes
-            ' SelectedIndex + 1.
-            SetUrl(TheResultUrl, Me.tabControl_webBrowsers.SelectedIndex, False, True)
+            SetUrl(TheResultUrl, Me.tabControl_webBrowsers.SelectedIndex + 1, False, True)
             tb_Url.Text = TheResultUrl
         End If
 
