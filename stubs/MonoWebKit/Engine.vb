@@ -113,7 +113,7 @@ Namespace Mono.WebKit
                     client.Encoding = Text.Encoding.UTF8
                     Return client.DownloadString(target)
                 End Using
-            Catch ex As Exception
+            Catch ex As System.Exception
                 Return String.Format("<html><head><title>{0}</title></head><body>{1}</body></html>", ex.GetType().Name, Net.WebUtility.HtmlEncode(ex.Message))
             End Try
         End Function
