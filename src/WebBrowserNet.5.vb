@@ -122,6 +122,9 @@ Partial Public Class WebBrowserNet
                                     BigRetmsg = "SAVECANCELED"
                                     Return True
                                 End If
+                            Else
+                                File.WriteAllText(ValeurRetour, CollHtml(0).InnerHtml)
+                                Return True
                             End If
                         Else
                             Retour = True
