@@ -60,6 +60,11 @@ Public Class Host
         Load(Sub() Browser.SetDocumentHtml(html))
     End Sub
 
+    ''' <summary>A page with the title as its title and text.</summary>
+    Public Shared Function Page(ByVal title As String) As String
+        Return String.Format("<html><head><title>{0}</title></head><body>{0}</body></html>", title)
+    End Function
+
     ''' <summary>A new folder of its own for a test's files.</summary>
     Public Shared Function NewFolder() As String
         Dim folder As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())

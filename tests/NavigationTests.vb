@@ -1,9 +1,5 @@
 Public Class NavigationTests
 
-    Private Shared Function Page(ByVal title As String) As String
-        Return String.Format("<html><head><title>{0}</title></head><body>{0}</body></html>", title)
-    End Function
-
     Private Shared Function TrustFile(ByVal ParamArray hosts As String()) As String
         Dim file As String = IO.Path.Combine(Host.NewFolder(), "sites.txt")
         IO.File.WriteAllLines(file, hosts)
@@ -13,7 +9,7 @@ Public Class NavigationTests
     <Fact>
     Public Sub SetUrlShowsAnHttpPageAndAddsItsHostToTheTrustedSites()
         Using server As New PageServer, h As New Host
-            server.Pages("a.html") = Page("Page A")
+            server.Pages("a.html") = Host.Page("Page A")
             h.Browser.FileSiteConfiance = TrustFile("example.org")
             Dim url As String = server.Url("a.html?x=1&y=2")
             h.Load(Sub() h.Browser.SetUrl(url))
@@ -30,14 +26,14 @@ Public Class NavigationTests
     Public Sub SetUrlShowsAnMhtFileThroughItsCopyInTheTempDirectory()
         Dim folder As String = Host.NewFolder()
         Dim mht As String = IO.Path.Combine(folder, "saved.mht")
-        IO.File.WriteAllText(mht, Page("Archive"))
+        IO.File.WriteAllText(mht, Host.Page("Archive"))
         Using h As New Host
             h.Browser.TempDirectory = IO.Path.Combine(folder, "tmp")
             IO.Directory.CreateDirectory(h.Browser.TempDirectory)
             h.Load(Sub() h.Browser.SetUrl(mht))
             Dim copies As String() = IO.Directory.GetFiles(IO.Path.Combine(folder, "tmp"), "MHT_*.mht")
             Assert.Single(copies)
-            Assert.Equal(Page("Archive"), IO.File.ReadAllText(copies(0)))
+            Assert.Equal(Host.Page("Archive"), IO.File.ReadAllText(copies(0)))
             Assert.Equal("Archive", h.Tabs.TabPages(0).Text)
             Assert.Equal(mht, h.Browser.CurrentFullUrl)
         End Using
@@ -46,8 +42,8 @@ Public Class NavigationTests
     <Fact>
     Public Sub SetUrlWithMinusOneOpensANewTab()
         Using server As New PageServer, h As New Host
-            server.Pages("a.html") = Page("Page A")
-            server.Pages("b.html") = Page("Page B")
+            server.Pages("a.html") = Host.Page("Page A")
+            server.Pages("b.html") = Host.Page("Page B")
             h.Browser.MultiTab = True
             h.Load(Sub() h.Browser.SetUrl(server.Url("a.html")))
             h.Load(Sub() Assert.Equal(2, h.Browser.SetUrl(server.Url("b.html"), -1)))
@@ -60,8 +56,8 @@ Public Class NavigationTests
     <Fact>
     Public Sub BackForwardAndRefreshFollowTheTabsHistory()
         Using server As New PageServer, h As New Host
-            server.Pages("a.html") = Page("Page A")
-            server.Pages("b.html") = Page("Page B")
+            server.Pages("a.html") = Host.Page("Page A")
+            server.Pages("b.html") = Host.Page("Page B")
             Dim back As Button = h.Part(Of Button)("bt_Back"), forward As Button = h.Part(Of Button)("bt_Forward")
             h.Load(Sub() h.Browser.SetUrl(server.Url("a.html")))
             Assert.False(back.Enabled)
@@ -74,7 +70,7 @@ Public Class NavigationTests
             Assert.True(forward.Enabled)
             h.Load(Sub() forward.PerformClick())
             Assert.Equal("Page B", h.Tabs.TabPages(0).Text)
-            server.Pages("b.html") = Page("Page B2")
+            server.Pages("b.html") = Host.Page("Page B2")
             h.Load(Sub() h.Part(Of Button)("bt_Refresh").PerformClick())
             Assert.Equal("Page B2", h.Tabs.TabPages(0).Text)
             Assert.Equal(2, h.Browser.GetHistoryList().Count)
@@ -84,7 +80,7 @@ Public Class NavigationTests
     <Fact>
     Public Sub TrustedSitesLetListedHostsPassAndReportTheOthers()
         Using server As New PageServer, h As New Host
-            server.Pages("a.html") = Page("Page A")
+            server.Pages("a.html") = Host.Page("Page A")
             h.Browser.FileSiteConfiance = TrustFile("127.0.0.1")
             h.Load(Sub() h.Browser.SetUrl(server.Url("a.html"), 0, False))
             Assert.Equal(0, h.Count("InvalidSiteConfiance"))
@@ -149,8 +145,8 @@ Public Class NavigationTests
     <Fact>
     Public Sub AddressBoxCompletesChecksAndOpensTheAddressInTheSelectedTab()
         Using server As New PageServer, h As New Host
-            server.Pages("a.html") = Page("Page A")
-            server.Pages("b.html") = Page("Page B")
+            server.Pages("a.html") = Host.Page("Page A")
+            server.Pages("b.html") = Host.Page("Page B")
             h.Browser.FileSiteConfiance = TrustFile("127.0.0.1")
             h.Browser.MultiTab = True
             h.Load(Sub() h.Browser.SetUrl(server.Url("a.html"), 0, False))

@@ -1,9 +1,5 @@
 Public Class TabTests
 
-    Private Shared Function Page(ByVal title As String) As String
-        Return String.Format("<html><head><title>{0}</title></head><body>{0}</body></html>", title)
-    End Function
-
     <Fact>
     Public Sub AddAndDeleteButtonsStayBetweenOneTabAndMaxTab()
         Using h As New Host
@@ -88,8 +84,8 @@ Public Class TabTests
             h.Browser.MultiTab = True
             h.Browser.TabCount = 2
             h.Browser.TabTitles = "Home||News"
-            h.Load(Sub() h.Browser.SetDocumentHtml(Page("First page"), 1))
-            h.Load(Sub() h.Browser.SetDocumentHtml(Page("Second page"), 2))
+            h.Load(Sub() h.Browser.SetDocumentHtml(Host.Page("First page"), 1))
+            h.Load(Sub() h.Browser.SetDocumentHtml(Host.Page("Second page"), 2))
             Assert.Equal("Home", h.Browser.GetTabCaption(1))
             Assert.Equal("Second page", h.Browser.GetTabCaption(2))
             Assert.Equal("Second page", h.Browser.GetTabCaption(9))
@@ -155,7 +151,7 @@ Public Class TabTests
     <Fact>
     Public Sub ScriptPopupsOpenInANewTabWhileJavaNewTabIsOn()
         Using server As New PageServer, h As New Host
-            server.Pages("pop.html") = Page("Popup")
+            server.Pages("pop.html") = Host.Page("Popup")
             h.Browser.MultiTab = True
             h.Browser.UserLevel = 3
             Dim cancel As Boolean = False
