@@ -11,16 +11,15 @@ Partial Public Class WebBrowserNet
     <System.Diagnostics.DebuggerNonUserCode()>
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
-            ' Only files whose full path starts with the directory text directly followed by MHT_
-            ' are deleted. These are the copies SetUrl makes through GetTempFile with the MHT_
-            ' prefix.
+            ' Only files of the directory whose name starts with MHT_ are deleted. These are the
+            ' copies SetUrl makes through GetTempFile with the MHT_ prefix.
             If Me.DeleteTmpMHT Then
                 ' This uses the same current-directory fallback as GetTempFile, so cleanup looks
                 ' where the copies were written.
                 If String.IsNullOrEmpty(_TempDirectory) Then TempDirectory = IO.Directory.GetCurrentDirectory
                 If IO.Directory.Exists(_TempDirectory) Then
                     For Each stmp As String In IO.Directory.EnumerateFiles(_TempDirectory)
-                        If stmp.StartsWith(String.Format("{0}MHT_", _TempDirectory), StringComparison.CurrentCultureIgnoreCase) Then IO.File.Delete(stmp)
+                        If IO.Path.GetFileName(stmp).StartsWith("MHT_", StringComparison.CurrentCultureIgnoreCase) Then IO.File.Delete(stmp)
                     Next
                 End If
             End If

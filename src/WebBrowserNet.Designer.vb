@@ -74,7 +74,6 @@ Partial Class WebBrowserNet
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.tabControl_webBrowsers.Font = New System.Drawing.Font("Tahoma", 7.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Pixel, CType(0, Byte))
-        Me.tabControl_webBrowsers.ItemSize = New System.Drawing.Size(60, 0)
         Me.tabControl_webBrowsers.Location = New System.Drawing.Point(3, 46)
         Me.tabControl_webBrowsers.Margin = New System.Windows.Forms.Padding(0)
         Me.tabControl_webBrowsers.Name = "tabControl_webBrowsers"

@@ -34,13 +34,24 @@ Public Class ClassTests
     End Sub
 
     <Fact>
-    Public Sub GetTempFileNamesAUniqueFileInTheFolder()
+    Public Sub GetTempFileNamesAUniqueFileAndDisposeRemovesTheMhtCopies()
+        Dim folder As String = Host.NewFolder()
+        For Each name As String In {"keep.txt", "a.mht", "b.mht"}
+            IO.File.WriteAllText(IO.Path.Combine(folder, name), Host.Page(name))
+        Next
         Using h As New Host
             Dim name As String = h.Browser.GetTempFile("", "/tmp/copies", "txt", "PRE_")
             Assert.Matches("^/tmp/copies\\PRE_[0-9a-f-]{36}\.txt$", name)
             Assert.NotEqual(name, h.Browser.GetTempFile("", "/tmp/copies", "txt", "PRE_"))
             Assert.StartsWith(IO.Directory.GetCurrentDirectory() & "\", h.Browser.GetTempFile(""))
+            h.Browser.MultiTab = True
+            h.Browser.TempDirectory = folder
+            h.Load(Sub() h.Browser.SetUrl(IO.Path.Combine(folder, "a.mht")))
+            h.Load(Sub() h.Browser.SetUrl(IO.Path.Combine(folder, "b.mht"), -1))
+            Assert.Equal(2, IO.Directory.GetFiles(folder, "MHT_*.mht").Length)
         End Using
+        Assert.Empty(IO.Directory.GetFiles(folder, "MHT_*"))
+        Assert.True(IO.File.Exists(IO.Path.Combine(folder, "keep.txt")))
     End Sub
 
     <Fact>

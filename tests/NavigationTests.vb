@@ -81,13 +81,17 @@ Public Class NavigationTests
     Public Sub TrustedSitesLetListedHostsPassAndReportTheOthers()
         Using server As New PageServer, h As New Host
             server.Pages("a.html") = Host.Page("Page A")
+            server.Pages("b.html") = Host.Page("Page B")
             h.Browser.FileSiteConfiance = TrustFile("127.0.0.1")
             h.Load(Sub() h.Browser.SetUrl(server.Url("a.html"), 0, False))
             Assert.Equal(0, h.Count("InvalidSiteConfiance"))
-            h.Load(Sub() h.Browser.SetUrl(String.Format("http://127.0.0.2:{0}/a.html", server.Port), 0, False))
-            Assert.Contains("InvalidSiteConfiance(Domain 127.0.0.2 Not found On Confiance File.)", h.Events)
+            Dim refused As String = String.Format("http://localhost:{0}/b.html", server.Port)
+            h.Browser.SetUrl(refused, 0, False)
+            Assert.False(Host.WaitFor(Function() h.Count("PageLoaded") > 1, 1))
+            Assert.Contains("InvalidSiteConfiance(Domain localhost Not found On Confiance File.)", h.Events)
+            Assert.Contains("Page A", h.Browser.DocumentText)
             h.Browser.EnableSiteConfiance = False
-            h.Load(Sub() h.Browser.SetUrl(String.Format("http://127.0.0.2:{0}/a.html", server.Port), 0, False))
+            h.Load(Sub() h.Browser.SetUrl(refused, 0, False))
             Assert.Equal(1, h.Count("InvalidSiteConfiance"))
         End Using
     End Sub
@@ -109,6 +113,8 @@ Public Class NavigationTests
     <Fact>
     Public Sub ParametersDialogSavesSitesAndAppliesItsSettings()
         Using h As New Host
+            h.ShowHtml("<html><body><a id='link' href='a.html'>a</a></body></html>")
+            h.Browser.SetAttribute("link", "href", "b.html")
             Dim file As String = TrustFile("a.org")
             h.Browser.FileSiteConfiance = file
             h.Browser.UserLevel = 3
@@ -127,6 +133,8 @@ Public Class NavigationTests
                                     End Sub
             closer.Start()
             h.Part(Of Button)("bt_Param").PerformClick()
+            Assert.False(Host.WaitFor(Function() h.Count("PageLoaded") > 1, 1))
+            Assert.Equal("b.html", h.Browser.GetAttribute("link", "href"))
             Assert.Equal("c.org", IO.File.ReadAllText(file))
             Assert.Equal(3, h.Browser.MaxTab)
             Assert.False(h.Browser.EnableSiteConfiance)

@@ -24,7 +24,7 @@ Public Class PageTests
     Public Sub ScriptForEditMarkerAddsStyleAndLocalScriptsToTheHead()
         Dim folder As String = Host.NewFolder()
         IO.File.WriteAllText(IO.Path.Combine(folder, "jquery-1.11.3.min.js"), "")
-        IO.File.WriteAllText(IO.Path.Combine(folder, "EditTable.js"), "")
+        IO.File.WriteAllText(IO.Path.Combine(folder, "EditTable.js"), "function enableEdition(s) { edited = s; }")
         Registry.CurrentUser.CreateSubKey("SOFTWARE\SnapShot\Config").SetValue("jspath", folder)
         Try
             Using h As New Host
@@ -34,6 +34,8 @@ Public Class PageTests
                 Assert.Contains(IO.Path.Combine(folder, "jquery-1.11.3.min.js"), head)
                 Assert.Contains(IO.Path.Combine(folder, "EditTable.js"), head)
                 Assert.Contains("var tableList = [];", head)
+                Dim msg As String = ""
+                Assert.True(h.Browser.EditTable("T1", True, msg), msg)
             End Using
         Finally
             Registry.CurrentUser.DeleteSubKeyTree("SOFTWARE\SnapShot")

@@ -66,8 +66,6 @@ Public Class TabTests
             h.Browser.MultiTab = True
             h.Browser.TabCount = 3
             h.Tabs.TabPages(1).Text = "second"
-            ' The designer's item height 0 is the default height on Windows; Mono keeps 0.
-            h.Tabs.ItemSize = New Size(60, 20)
             Dim r As Rectangle = h.Tabs.GetTabRect(1)
             Cursor.Position = h.Tabs.PointToScreen(New Point(r.X + r.Width \ 2, r.Y + r.Height \ 2))
             GetType(Control).GetMethod("OnMouseClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(h.Tabs, {New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)})

@@ -55,12 +55,21 @@ Namespace Mono.WebKit
             Return CType(Wrap(Html.Descendants(name).FirstOrDefault()), Element)
         End Function
 
-        ''' <summary>Runs the page's inline scripts in order; a script with a src is not fetched.</summary>
+        ''' <summary>
+        ''' Runs the page's scripts in document order: a script with a src is fetched from its
+        ''' address, resolved against the page's (an about:blank page has none to resolve against);
+        ''' one that can't be loaded or fails is skipped.
+        ''' </summary>
         Friend Sub RunScripts()
+            Dim page As New Uri(Address)
             For Each node As HtmlNode In Html.Descendants("script").ToList()
-                If node.Attributes.Contains("src") Then Continue For
+                Dim src As String = node.GetAttributeValue("src", "")
                 Try
-                    Script.Execute(node.InnerText)
+                    If Not node.Attributes.Contains("src") Then
+                        Script.Execute(node.InnerText)
+                    Else
+                        Script.Execute(Engine.Download(If(page.Scheme = "about", New Uri(Engine.Address(src)), New Uri(page, src))))
+                    End If
                 Catch ex As Exception
                 End Try
             Next

@@ -75,9 +75,18 @@ Namespace Mono.WebKit
             Return If(Page.Body Is Nothing, "", Page.Body.InnerText.Trim())
         End Function
 
-        ''' <summary>Raises the load events of a page already parsed, after running its scripts.</summary>
+        ''' <summary>
+        ''' Raises the load events of a page already parsed, after running its scripts. Mono's
+        ''' WebBrowser raises Navigating from LoadStarted with its own arguments and does not hand
+        ''' their Cancel back: a handler added last reads it, and a cancelled page is not loaded.
+        ''' </summary>
         Private Sub Finish(ByVal shown As Document)
+            Dim cancelled As Boolean = False
+            Dim readCancel As WebBrowserNavigatingEventHandler = Sub(sender, e) cancelled = e.Cancel
+            AddHandler CType(Host, System.Windows.Forms.WebBrowser).Navigating, readCancel
             RaiseEvent LoadStarted(Me, New LoadStartedEventArgs(shown.Url, ""))
+            RemoveHandler CType(Host, System.Windows.Forms.WebBrowser).Navigating, readCancel
+            If cancelled Then Return
             RaiseEvent LoadCommited(Me, New LoadCommitedEventArgs(shown.Url))
             Page = shown
             Page.RunScripts()
@@ -98,32 +107,45 @@ Namespace Mono.WebKit
         End Sub
 
         ''' <summary>The address as an absolute URI; a local path, even with backslashes, becomes file://.</summary>
-        Private Shared Function Address(ByVal url As String) As String
+        Friend Shared Function Address(ByVal url As String) As String
             Dim parsed As Uri = Nothing
             If Uri.TryCreate(url, UriKind.Absolute, parsed) AndAlso Not parsed.IsFile Then Return parsed.AbsoluteUri
             Return New Uri(IO.Path.GetFullPath(url.Replace("\"c, "/"c).Replace("file:///", "/"))).AbsoluteUri
         End Function
 
         Private Shared Function Fetch(ByVal url As String) As String
-            Dim target As New Uri(Address(url))
             Try
-                If target.IsFile Then Return IO.File.ReadAllText(target.LocalPath)
-                If target.Scheme = "about" Then Return ""
-                Using client As New Net.WebClient()
-                    client.Encoding = Text.Encoding.UTF8
-                    Return client.DownloadString(target)
-                End Using
+                Return Download(New Uri(Address(url)))
             Catch ex As System.Exception
                 Return String.Format("<html><head><title>{0}</title></head><body>{1}</body></html>", ex.GetType().Name, Net.WebUtility.HtmlEncode(ex.Message))
             End Try
+        End Function
+
+        ''' <summary>The text at the address; throws when it can't be had.</summary>
+        Friend Shared Function Download(ByVal target As Uri) As String
+            If target.IsFile Then Return IO.File.ReadAllText(target.LocalPath)
+            If target.Scheme = "about" Then Return ""
+            Using client As New Net.WebClient()
+                client.Encoding = Text.Encoding.UTF8
+                Return client.DownloadString(target)
+            End Using
         End Function
 
         Public Sub Reload() Implements INavigation.Reload
             If Page.Url = "about:blank" Then ShowText(Page.Source) Else Go(Page.Url)
         End Sub
 
+        ''' <summary>
+        ''' Mono's Refresh(IfExpired), which Control.OnEnabledChanged calls, arrives as None: a page
+        ''' held here never expires, so only Proxy (Normal) and Full (Completely) reload it. Mono's
+        ''' Refresh has already marked its document as not ready: None marks it ready again.
+        ''' </summary>
         Public Sub Reload(ByVal option1 As ReloadOption) Implements INavigation.Reload
-            Reload()
+            If option1 <> ReloadOption.None Then
+                Reload()
+            ElseIf Host IsNot Nothing Then
+                GetType(WebBrowserBase).GetField("documentReady", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Host, True)
+            End If
         End Sub
 
         Public Sub Go(ByVal url As String, ByVal flags As LoadFlags) Implements INavigation.Go

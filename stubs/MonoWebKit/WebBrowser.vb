@@ -33,8 +33,14 @@ Namespace Mono.WebKit
 
         Private ReadOnly Target As New Engine()
 
+        ''' <summary>
+        ''' The proxy gets a context of its own: Mono calls a context-bound proxy's method directly,
+        ''' not through Invoke, when its target context is the calling thread's, and the finalizer
+        ''' thread has none, as a new proxy has none.
+        ''' </summary>
         Public Sub New(ByVal serverType As Type)
             MyBase.New(serverType)
+            GetType(RealProxy).GetField("_targetContext", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Me, New Contexts.Context())
         End Sub
 
         Public Overrides Function Invoke(ByVal msg As IMessage) As IMessage
