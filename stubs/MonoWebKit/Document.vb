@@ -63,11 +63,11 @@ Namespace Mono.WebKit
         Friend Sub RunScripts()
             Dim page As New Uri(Address)
             For Each node As HtmlNode In Html.Descendants("script").ToList()
-                Dim src As String = node.GetAttributeValue("src", "")
                 Try
                     If Not node.Attributes.Contains("src") Then
                         Script.Execute(node.InnerText)
                     Else
+                        Dim src As String = node.GetAttributeValue("src", "")
                         Script.Execute(Engine.Download(If(page.Scheme = "about", New Uri(Engine.Address(src)), New Uri(page, src))))
                     End If
                 Catch ex As Exception
