@@ -68,8 +68,8 @@ Public Class ExtendedWebBrowser
         End Try
     End Function
     Public Function GetHistory() As List(Of String)
-        ' Each entry is reduced to the first 10 characters of its content.
-        Return (From p In Histories Select p.HistoryContent.Substring(0, 10)).ToList
+        ' Each entry is reduced to the first 10 characters of its content; a shorter one is kept whole.
+        Return (From p In Histories Select p.HistoryContent.Substring(0, Math.Min(10, p.HistoryContent.Length))).ToList
     End Function
     ''' <summary>
     ''' Steps one entry back. info is left untouched when already at the first entry or when the

@@ -27,14 +27,14 @@ Public Class SiteConfiance
     End Sub
 
     ''' <summary>
-    ''' A path that does not exist is stored as empty, which IsConfiance then treats as no file, so
-    ''' every url is trusted.
+    ''' A path that does not exist is kept as it is, so IsConfiance refuses every url with "File
+    ''' Not Found" until the file is there.
     ''' </summary>
     Public Sub New(ByVal fileName As String)
         If System.IO.File.Exists(fileName) Then
             _FileName = fileName
         Else
-            _FileName = ""
+            _FileName = fileName
         End If
     End Sub
 #End Region
@@ -59,7 +59,7 @@ Public Class SiteConfiance
                 Return System.String.Empty
             End Try
         End If
-
+        Return System.String.Empty
     End Function
 
     Public Function SaveConfianceString(ByVal urls As String, ByRef BigRetMsg As String) As Boolean
@@ -194,7 +194,8 @@ Public Class SiteConfiance
             Return True
         Else
             BigRetMsg = "File Not Found"
-            _FileName = ""
+            ' The missing path is kept, so the trust check refuses rather than trusts every url.
+            _FileName = fileName
             Return False
         End If
     End Function

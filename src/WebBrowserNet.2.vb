@@ -213,7 +213,8 @@ Partial Public Class WebBrowserNet
             CodeError += 1
             Dim inprocServer32 As RegistryKey = k.OpenSubKey("InprocServer32", True)
             CodeError += 1
-            k.DeleteSubKey("CodeBase", False)
+            inprocServer32.DeleteValue("CodeBase", False)
+            inprocServer32.Close()
             CodeError += 1
             k.Close()
             CodeError += 1
@@ -289,8 +290,9 @@ Partial Public Class WebBrowserNet
     Public ReadOnly Property BrowserVersion() As String
         Get
             ' A new ExtendedWebBrowser is created on every read, only to read its Version.
-            Dim Browser As New ExtendedWebBrowser
-            Return Browser.Version.ToString
+            Using Browser As New ExtendedWebBrowser
+                Return Browser.Version.ToString
+            End Using
         End Get
 
     End Property

@@ -134,6 +134,7 @@ Partial Public Class WebBrowserNet
         End If
 
         Dim rv As String = CStr(EmulVal.GetValue("jspath"))
+        EmulVal.Close()
 
         Return (rv)
     End Function
@@ -170,7 +171,7 @@ Partial Public Class WebBrowserNet
                 ' The per-user emulation key is created when missing, then reopened with write
                 ' access.
                 If EmulVal Is Nothing Then
-                    retVal.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
+                    retVal.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree).Close()
                     EmulVal = retVal.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, System.Security.AccessControl.RegistryRights.FullControl)
                 End If
 
@@ -242,6 +243,8 @@ Partial Public Class WebBrowserNet
             End If
         Catch ex As Exception
             Throw ex
+        Finally
+            If EmulVal IsNot Nothing Then EmulVal.Close()
         End Try
 
     End Sub
@@ -323,13 +326,14 @@ Partial Public Class WebBrowserNet
             ' rien
         Else
             If TheCommand = "COMMENTS" Then
-                Dim ctrlC As New InputComments
+                Using ctrlC As New InputComments
 
-                ' A cancelled comment dialog sends nothing.
-                If ctrlC.ShowDialog() = Windows.Forms.DialogResult.OK Then
-                    BigRetMsg = ""
-                    ButtonCommand(TheCommand, ctrlC.TheComment, BigRetMsg)
-                End If
+                    ' A cancelled comment dialog sends nothing.
+                    If ctrlC.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                        BigRetMsg = ""
+                        ButtonCommand(TheCommand, ctrlC.TheComment, BigRetMsg)
+                    End If
+                End Using
             Else
                 ButtonCommand(TheCommand, Pattern, BigRetMsg)
             End If
@@ -402,6 +406,7 @@ Partial Public Class WebBrowserNet
                     Dim CurProcess As System.Diagnostics.Process = System.Diagnostics.Process.GetCurrentProcess()
 
                     rv = EmulVal.GetValue(String.Format("{0}.exe", CurProcess.ProcessName))
+                    EmulVal.Close()
 
                     If rv IsNot Nothing Then
                         Lab = rv.ToString()
@@ -715,6 +720,8 @@ Partial Public Class WebBrowserNet
         ' example, "Home||News" gives tab 2 an empty TabTitle, so it shows the document title.
         ' Entries beyond the open tabs are ignored because no tab is added.
         Dim listTitles As List(Of String) = _TabTitles.Split(spliter, StringSplitOptions.None).ToList()
+        ' Each lookup selects its tab, so the tab selected before is selected again afterwards.
+        Dim SelectedTab As TabPage = Me.tabControl_webBrowsers.SelectedTab
 
         For idx As Integer = 0 To listTitles.Count - 1
             Dim TheBrowser As ExtendedWebBrowser = Nothing
@@ -723,6 +730,7 @@ Partial Public Class WebBrowserNet
                 TheBrowser.TabTitle = listTitles(idx)
             End If
         Next
+        Me.tabControl_webBrowsers.SelectedTab = SelectedTab
 
         Return (True)
     End Function
@@ -820,7 +828,10 @@ Partial Public Class WebBrowserNet
     Public Function RemoveTab(ByVal pageidx As Integer) As Boolean
         ' Un tab remove arrive pour fermer un WebBrowser
         If Me.tabControl_webBrowsers.TabPages.Count > pageidx And Me.tabControl_webBrowsers.TabPages.Count <> 1 Then
-            Me.tabControl_webBrowsers.TabPages.Remove(Me.tabControl_webBrowsers.TabPages(pageidx))
+            Dim RemovedTab As TabPage = Me.tabControl_webBrowsers.TabPages(pageidx)
+            Me.tabControl_webBrowsers.TabPages.Remove(RemovedTab)
+            ' Disposing the page disposes its browser too.
+            RemovedTab.Dispose()
             ' The tab that moved into the removed index is selected, or the new last tab. For
             ' example, removing index 2 of 3 selects index 1.
             Me.tabControl_webBrowsers.SelectedIndex = Min(Me.tabControl_webBrowsers.TabPages.Count - 1, pageidx)
@@ -878,8 +889,12 @@ Partial Public Class WebBrowserNet
             End If
 
             Dim clipBoardTxt As String = ""
-            Dim clipObj As System.Windows.Forms.IDataObject = Clipboard.GetDataObject()
-
+            Dim clipData As System.Windows.Forms.IDataObject = Clipboard.GetDataObject()
+            ' GetDataObject gives a live view of the clipboard, so its content is copied out.
+            Dim clipObj As New System.Windows.Forms.DataObject
+            For Each clipFormat As String In clipData.GetFormats()
+                clipObj.SetData(clipFormat, clipData.GetData(clipFormat))
+            Next
 
             ' The current clipboard content is saved before Copy and restored afterwards. The
             ' selection text is captured without leaving it on the user's clipboard.

@@ -403,20 +403,20 @@ Partial Public Class WebBrowserNet
             If Not String.IsNullOrEmpty(jsPath) Then
                 fileName = IO.Path.Combine(jsPath, "jquery-1.11.3.min.js")
                 If Not IO.File.Exists(fileName) Then
-                    fileName = "http://203.0.113.10/common/jquery-1.11.3.min.js"
+                    fileName = "https://203.0.113.10/common/jquery-1.11.3.min.js"
                 End If
             Else
-                fileName = "http://203.0.113.10/common/jquery-1.11.3.min.js"
+                fileName = "https://203.0.113.10/common/jquery-1.11.3.min.js"
             End If
             scriptAddToHead &= String.Format("<script type='text/javascript' src='{0}' id='jquery_1_11_3.min.js' ></script>{1}", fileName, Environment.NewLine)
 
             If Not String.IsNullOrEmpty(jsPath) Then
                 fileName = IO.Path.Combine(jsPath, "EditTable.js")
                 If Not IO.File.Exists(fileName) Then
-                    fileName = "http://203.0.113.10/common/EditTable.js"
+                    fileName = "https://203.0.113.10/common/EditTable.js"
                 End If
             Else
-                fileName = "http://203.0.113.10/common/EditTable.js"
+                fileName = "https://203.0.113.10/common/EditTable.js"
             End If
             scriptAddToHead &= String.Format("<script type='text/javascript' src='{0}' id='EditTable.js' ></script>{1}", fileName, Environment.NewLine)
 
@@ -505,9 +505,8 @@ Partial Public Class WebBrowserNet
         If Not web Is Nothing Then
 
             web.IsMHT = False
-            ' The url must be at least four characters long, otherwise Substring throws before any
-            ' tab is touched. Only a .mht ending, in any case, takes the copy path.
-            If url.Substring(url.Length - 4, 4).Equals(".mht", StringComparison.CurrentCultureIgnoreCase) Then
+            ' Only a .mht ending, in any case, takes the copy path.
+            If url.EndsWith(".mht", StringComparison.CurrentCultureIgnoreCase) Then
 
                 Dim tmpFileName As String
                 Dim fileUri As Uri
@@ -558,7 +557,7 @@ Partial Public Class WebBrowserNet
         End If
     End Sub
 
-    Public Function GetActiveDOM() As String
+    Public Function GetActiveDOM() As Object
         Dim errorMsg As String = ""
         Dim currentBrowser As ExtendedWebBrowser = Nothing
         If GetBrowserInTab(tabControl_webBrowsers.SelectedTab, currentBrowser, errorMsg) Then

@@ -267,9 +267,9 @@ Partial Public Class WebBrowserNet
                     Dim Comment As String = ""
                     Comment = String.Format("<span style='padding-bottom: 1px; color:black; background-color: #ffff00; margin: 0px; padding-left: 1px; padding-right: 1px; display: inline; padding-top: 1px; font-family: Calibri; font-size: 11px; border-style: none; border-width: 0px; font-weight: lighter; font-style: normal;'> {0} </span> ", ValeurRetour)
                     ' pasteHTML replaces the current selection, or inserts at the caret if nothing
-                    ' is selected, with a yellow-highlighted span around ValeurRetour. This branch
-                    ' has no Return, so it leaves the Select and ends at the final Return False.
+                    ' is selected, with a yellow-highlighted span around ValeurRetour.
                     r1.pasteHTML(Comment)
+                    Return True
 
 
                 Case "DEBUG"
@@ -291,7 +291,7 @@ Partial Public Class WebBrowserNet
         End Try
 
 
-        ' Reached by branches without their own Return, such as COMMENTS and DEBUG.
+        ' Reached by the branch without its own Return, DEBUG.
         Return False
     End Function
 
@@ -370,7 +370,13 @@ Partial Public Class WebBrowserNet
         If GetCurrentBrowser(webBrowser, motif) Then
             Dim TabTask As New CollInteropVB
 
-            TabTask = DirectCast(webBrowser.Document.InvokeScript("ReadAllData"), CollInteropVB)
+            ' The page's ReadAllData gives XML, which ReadAllData turns into the tasks; each is
+            ' sent to the host through TaskUpdated.
+            If ReadAllData(TabTask, motif) Then
+                For idx As Integer = 0 To TabTask.Count - 1
+                    OnTaskUpdated(data.context, TabTask(idx).Value)
+                Next
+            End If
 
         End If
     End Sub
@@ -390,7 +396,7 @@ Partial Public Class WebBrowserNet
         Return False
     End Function
 
-    Public Function ReadAllData(ByRef data As CollInteropVB, ByVal BigRetMsg As String) As Boolean
+    Public Function ReadAllData(ByRef data As CollInteropVB, ByRef BigRetMsg As String) As Boolean
         Dim motif As String = ""
         Dim webBrowser As ExtendedWebBrowser = Nothing
 

@@ -230,7 +230,7 @@ Partial Public Class WebBrowserNet
             Return True
         Catch ex As Exception
             BigRetMsg = String.Format("Err Retaille : {0}", ex.Message)
-            Return True
+            Return False
         End Try
     End Function
 
@@ -327,7 +327,7 @@ Partial Public Class WebBrowserNet
     Public Sub TestShowErrorScript(ByVal index As Integer)
         Dim TheBrowser As ExtendedWebBrowser = Nothing
         Dim ErrorMsg As String = ""
-        If index < Me.tabControl_webBrowsers.TabCount Then
+        If index > 0 And index <= Me.tabControl_webBrowsers.TabCount Then
             If GetBrowserInTab(Me.tabControl_webBrowsers.TabPages(index - 1), TheBrowser, ErrorMsg) Then
                 MessageBox.Show(String.Format("{0}", TheBrowser.ScriptErrorsSuppressed))
             End If
@@ -363,7 +363,7 @@ Partial Public Class WebBrowserNet
         Return MyRange.text.Substring(0, 1)
     End Function
     Private Function NextChar(ByVal MyRange As mshtml.IHTMLTxtRange) As String
-        MyRange.moveStart("character", -1)
+        MyRange.moveEnd("character", 1)
         Return MyRange.text.Substring(MyRange.text.Length - 1)
     End Function
 #End Region
@@ -379,6 +379,8 @@ Partial Public Class WebBrowserNet
         ' Milliseconds since the start of the current hour, the same scale as LastClickTime. For
         ' example, 05:12.345 gives 5*60000 + 12*1000 + 345 = 312345.
         Dim CurrentTime As Integer = ((DateTime.Now.Minute * 60) * 1000) + (DateTime.Now.Second * 1000) + (DateTime.Now.Millisecond)
+        ' Past the hour since the click, the time is counted on from the click's hour.
+        If CurrentTime < LastClickTime Then CurrentTime += 3600000
         ' Polls on each tick until more than _TimerDblClick milliseconds have passed since the
         ' last click. Only then does it stop the timer and run ExecDblClick once.
         If CurrentTime - LastClickTime > _TimerDblClick Then

@@ -196,10 +196,10 @@ Partial Public Class WebBrowserNet
                     If Not [String].IsNullOrEmpty(pathjs) Then
                         pathjs = Path.Combine(pathjs, "jquery-1.11.3.min.js")
                         If Not File.Exists(pathjs) Then
-                            pathjs = "http://203.0.113.10/common/jquery-1.11.3.min.js"
+                            pathjs = "https://203.0.113.10/common/jquery-1.11.3.min.js"
                         End If
                     Else
-                        pathjs = "http://203.0.113.10/common/jquery-1.11.3.min.js"
+                        pathjs = "https://203.0.113.10/common/jquery-1.11.3.min.js"
                     End If
                     jScript.setAttribute("src", pathjs, 1)
                     jScript.setAttribute("id", "jquery_1_11_3.min.js", 1)

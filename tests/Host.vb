@@ -90,6 +90,9 @@ Public Class Host
         Events.Add("ClickFocus(" & Context & "," & Focus & ")")
         Browser.RetClickFocus = "back to " & Focus
     End Sub
+    Private Sub Browser_TaskUpdated(Context As String, ByRef Focus As GanttData) Handles Browser.TaskUpdated
+        Events.Add("TaskUpdated(" & Context & "," & Focus.focus & ")")
+    End Sub
     Private Sub Browser_TaskDblClick(Context As String, ByRef Focus As GanttData) Handles Browser.TaskDblClick
         Events.Add("TaskDblClick(" & Context & ")")
         LastTask = Focus

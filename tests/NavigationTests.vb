@@ -74,6 +74,8 @@ Public Class NavigationTests
             h.Load(Sub() h.Part(Of Button)("bt_Refresh").PerformClick())
             Assert.Equal("Page B2", h.Tabs.TabPages(0).Text)
             Assert.Equal(2, h.Browser.GetHistoryList().Count)
+            h.ShowHtml("<b>b</b>")
+            Assert.Equal("<b>b</b>", h.Browser.GetHistoryList().Last())
         End Using
     End Sub
 
@@ -107,6 +109,10 @@ Public Class NavigationTests
             Assert.Equal({"a.org", "b.org"}, IO.File.ReadAllLines(file))
             h.Browser.FileSiteConfiance = file & ".missing"
             Assert.Equal(file, h.Browser.FileSiteConfiance)
+            Dim page As String = IO.Path.Combine(Host.NewFolder(), "page.html")
+            IO.File.WriteAllText(page, Host.Page("Local"))
+            h.Browser.SetUrl(page, 0, False)
+            Assert.True(Host.WaitFor(Function() h.Events.Contains("InvalidSiteConfiance(File Not Found)")))
         End Using
     End Sub
 

@@ -8,6 +8,7 @@ Public Class PageTests
         "function getEdited() { return edited; }" &
         "function ReadAllData() { return '<tasks><task><id>4</id><text>Build</text><start_date>2024-03-01</start_date><end_date>2024-03-03</end_date><open>true</open><parent>0</parent><progress>0</progress><focus>F4</focus><duration>2</duration><changed>false</changed></task><note/><task><id>5</id><text>Test</text><start_date>2024-03-04</start_date><end_date>2024-03-05</end_date><open>false</open><parent>4</parent><progress>1</progress><focus>F5</focus><duration>1</duration><changed>true</changed></task></tasks>'; }" &
         "function clickIt() { var o = { context: 'c', focus: 'f' }; window.external.SendValue(o); return o.RetClickFocus; }" &
+        "function sendAll() { window.external.SendAllTask({ context: 'all' }); }" &
         "function dblClickTask() { window.external.SendTaskDblClick({ context: 'ctx', focus: { id: 3, text: 'Task 3', start_date: '2024-03-01', end_date: '2024-03-05', duration: 4, progress: 0.5, open: true, focus: 'F3', parent: 1 } }); }" &
         "</script>"
 
@@ -98,7 +99,7 @@ Public Class PageTests
     End Sub
 
     <Fact>
-    Public Sub PageCallsToTheHostRaiseClickFocusAndTaskDblClick()
+    Public Sub PageCallsToTheHostRaiseClickFocusTaskDblClickAndTaskUpdated()
         Using h As New Host
             h.ShowHtml("<html><head>" & Scripts & "</head><body></body></html>")
             Dim ret As String = "", msg As String = ""
@@ -112,6 +113,8 @@ Public Class PageTests
             Assert.Equal(New Date(2024, 3, 5), h.LastTask.end_date)
             Assert.Equal(0.5, h.LastTask.progress)
             Assert.Equal("F3", h.LastTask.focus)
+            Assert.True(h.Browser.RunScript("sendAll", "", ret, msg))
+            Assert.Equal({"TaskUpdated(all,F4)", "TaskUpdated(all,F5)"}, h.Events.Where(Function(e) e.StartsWith("TaskUpdated")))
         End Using
     End Sub
 

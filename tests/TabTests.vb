@@ -98,6 +98,10 @@ Public Class TabTests
             Assert.Equal(12, h.Tabs.Font.Size)
             h.Browser.TabFont()
             Assert.Equal(12, h.Tabs.Font.Size)
+            h.Browser.TabTitles = "Home"
+            h.Load(Sub() h.Browser.SetDocumentHtml(Host.Page("Third page"), -1))
+            Assert.Equal(3, h.Browser.Tab)
+            Assert.Equal("Third page", h.Browser.GetTabCaption(3))
         End Using
     End Sub
 

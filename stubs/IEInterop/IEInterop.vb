@@ -30,6 +30,7 @@ Namespace mshtml
         Property text As String
         Sub pasteHTML(ByVal html As String)
         Function moveStart(ByVal Unit As String, Optional ByVal Count As Integer = 1) As Integer
+        Function moveEnd(ByVal Unit As String, Optional ByVal Count As Integer = 1) As Integer
     End Interface
 
     Public Interface IHTMLElement
