@@ -31,11 +31,7 @@ Public Class SiteConfiance
     ''' Not Found" until the file is there.
     ''' </summary>
     Public Sub New(ByVal fileName As String)
-        If System.IO.File.Exists(fileName) Then
-            _FileName = fileName
-        Else
-            _FileName = fileName
-        End If
+        _FileName = fileName
     End Sub
 #End Region
 
