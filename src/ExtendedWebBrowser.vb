@@ -227,9 +227,6 @@ Public Class ExtendedWebBrowser
                     ' removed.
                     If m.WParam.ToInt32() = WM_DESTROY Then
 
-                        Dim myMessage As New Windows.Forms.Message
-                        myMessage.Msg = WM_DESTROY
-
                         Dim tPage As TabPage = TryCast(Me.Parent, TabPage)
                         If tPage IsNot Nothing Then
                             Dim myTab As TabControl = TryCast(tPage.Parent, TabControl)

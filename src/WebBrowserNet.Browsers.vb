@@ -108,7 +108,6 @@ Partial Public Class WebBrowserNet
 
             If GetCurrentBrowser(CurrentBrowser, BigRetMsg) = True Then
                 GetBrowserInTab(Me.tabControl_webBrowsers.SelectedTab, CurrentBrowser, BigRetMsg)
-                Dim emptyObj As Object = Nothing
                 Dim frRef As Object = CurrentBrowser.ActiveXInstance
                 ' Exceptions are swallowed, so a failed zoom leaves the page unchanged without
                 ' notice.
@@ -547,12 +546,7 @@ Partial Public Class WebBrowserNet
     Private Sub tb_Url_Enter(sender As System.Object, e As System.EventArgs) Handles tb_Url.Enter
         Try
 
-            Dim ctrlParent As Object
-            ctrlParent = New Object
-
-            ctrlParent = Me.Parent
-
-            Dim TheTest As Long = 123
+            Dim ctrlParent As Control = Me.Parent
 
             ' The Parent reference is kept and assigned back after the form validates. Any
             ' exception, such as hosting without a parent form, is ignored so focus handling still
@@ -700,8 +694,6 @@ Partial Public Class WebBrowserNet
     End Function
 
     Private Sub TheBrowser_PreviewKeyDown(sender As Object, e As PreviewKeyDownEventArgs)
-        Dim tst As Integer = 1
-
     End Sub
 
     Private Function BuildTitles() As Boolean

@@ -6,8 +6,6 @@ Partial Public Class WebBrowserNet
     Inherits System.Windows.Forms.UserControl
     Implements __IControlEvents
 
-    Private _siteConfiance As SiteConfiance
-
     <System.Diagnostics.DebuggerNonUserCode()>
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         Try
@@ -164,10 +162,8 @@ Partial Public Class WebBrowserNet
         tb_Url.Anchor = AnchorStyles.None
         PanelButtonDirect.Anchor = AnchorStyles.None
 
-        Dim offTop As Integer = 4 + 0
-        Dim offLeft As Integer = 4 + 0
-        Dim offTopnavig As Integer = 4 + 0
-        Dim offLeftnavig As Integer = 4 + 0
+        Dim offTop As Integer = 4
+        Dim offTopnavig As Integer = 4
 
 
         ' The URL box leaves on the right the same margin it has on the left, minus room for the
@@ -435,8 +431,6 @@ Partial Public Class WebBrowserNet
         _AfterSetUrl = False
         Dim errIdx As Integer = 0
 
-
-        Dim NewIndexTab As Boolean = _JavaNewTab
 
         Dim web As ExtendedWebBrowser = New ExtendedWebBrowser
         Dim msgerror As String = ""

@@ -27,9 +27,8 @@ Partial Public Class WebBrowserNet
             Dim retmsg As String = ""
             Dim tableS As List(Of String) = TableList.Split(separator, StringSplitOptions.RemoveEmptyEntries).ToList()
             Dim table As String = tableS.Aggregate("", Function(ByVal ag As String, ByVal Current As String) If((ag.Length = 0), "'" & Current.Replace("\", "\\").Replace("'", "\'"), ag & "','" & Current.Replace("\", "\\").Replace("'", "\'")))
-            Dim Endarray As String = ""
             Dim FirstChar As String = "["
-            Endarray = If((table.Length = 0), "];", "'];")
+            Dim Endarray As String = If((table.Length = 0), "];", "'];")
             table = FirstChar & table & Endarray
             ' ajout de la table en varglobale
             Call AddGlobalVarOnScript("tableList", table)
@@ -47,24 +46,19 @@ Partial Public Class WebBrowserNet
     End Function
 
     Public Function AddGlobalVarOnScript(varName As String, valeur As String) As Boolean
-        Dim retValue As Object
         Dim Script As String = ""
         Dim Separator As String = "#"
-        Dim ret As Boolean
-        Dim EnableShorcuts As Boolean
         Dim sep As String() = {Separator}
         Dim _ScriptStr = [String].Format("var {0} = {1};", varName, valeur)
         Dim args As String() = _ScriptStr.Split(sep, StringSplitOptions.RemoveEmptyEntries)
         Dim CurrentBrowser As ExtendedWebBrowser = Nothing
-        ret = GetCurrentBrowser(CurrentBrowser, Script)
 
-        If ret Then
-            EnableShorcuts = CurrentBrowser.WebBrowserShortcutsEnabled
+        If GetCurrentBrowser(CurrentBrowser, Script) Then
             Dim objDoc As System.Windows.Forms.HtmlDocument = CurrentBrowser.Document
             If IsNothing(objDoc) Then
                 Return False
             Else
-                retValue = objDoc.InvokeScript("eval", args)
+                objDoc.InvokeScript("eval", args)
             End If
             Return True
         End If
@@ -73,18 +67,15 @@ Partial Public Class WebBrowserNet
 
 
     Public Function RunScript(functionName As String, value As String, ByRef returnvalue As String, ByRef BigRetMsg As String) As Boolean
-        Dim retValue As Object
         Dim CurrentBrowser As ExtendedWebBrowser = Nothing
         Dim Script As String = ""
         Dim Separator As String = "#"
         Dim CheckExistence As Boolean
-        Dim ret As Boolean
 
         Dim sep As String() = {Separator}
         Dim _ScriptStr As String = [String].Format("var testexist = function(){{if (typeof({0}) == 'function') {{return true;}} else {{return false;}}}}; testexist();", functionName)
         Dim args2 As String() = _ScriptStr.Split(sep, StringSplitOptions.RemoveEmptyEntries)
-        ret = GetCurrentBrowser(CurrentBrowser, Script)
-        If ret Then
+        If GetCurrentBrowser(CurrentBrowser, Script) Then
             Try
                 Dim objDoc As System.Windows.Forms.HtmlDocument = CurrentBrowser.Document
                 If IsNothing(objDoc) Then
@@ -95,8 +86,7 @@ Partial Public Class WebBrowserNet
                 CheckExistence = objDoc.InvokeScript("eval", args2) = True
                 If CheckExistence Then
                     Dim args = value.Split(sep, StringSplitOptions.None)
-                    retValue = objDoc.InvokeScript(functionName, args)
-                    returnvalue = retValue
+                    returnvalue = objDoc.InvokeScript(functionName, args)
                     Return True
                 Else
                     BigRetMsg = functionName & " Missing"
