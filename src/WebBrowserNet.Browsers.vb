@@ -55,7 +55,7 @@ Partial Public Class WebBrowserNet
             title = Doc.Title
             ' Titles of 25 or more characters are cut to the first 21 plus "...". A 30-character
             ' title becomes 24 characters.
-            If title.Length >= HOffset_Navigator Then
+            If title.Length >= 25 Then
                 title = title.Substring(0, 21) + "..."
             End If
         End If

@@ -68,7 +68,7 @@ Partial Public Class WebBrowserNet
                     Button1.Enabled = True
                     ' This light-blue back colour marks edit mode. NOEDIT restores
                     ' MultiTabBackColor.
-                    Bt_Right3.BackColor = System.Drawing.Color.FromArgb(CType(CType(171, Byte), Integer), CType(CType(231, Byte), Integer), CType(CType(255, Byte), Integer))
+                    Bt_Right3.BackColor = System.Drawing.Color.FromArgb(171, 231, 255)
                     Return True
 
                 Case "NOEDIT"

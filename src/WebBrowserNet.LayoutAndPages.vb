@@ -171,30 +171,30 @@ Partial Public Class WebBrowserNet
         tb_Url.Size = New System.Drawing.Size(tabControl_webBrowsers.Width - 2 * tb_Url.Left, tb_Url.Height)
         If _ShowNavigator Then tb_Url.Size = New System.Drawing.Size(tabControl_webBrowsers.Width - 2 * tb_Url.Left - HOffset_Navigator, tb_Url.Height)
 
-        ' Max(45, 45) is simply 45. With URL and navigator, the tabs start at 4 + 45 = 49, or 89
-        ' with direct buttons, which then sit at 49.
+        ' With URL and navigator, which share a row, the tabs start at 4 + 45 = 49, or 89 with
+        ' direct buttons, which then sit at 49.
         If _ShowUrl And _ShowNavigator Then
             If Not _ShowButtonDirect Then
-                offTop = offTop + Max(45, 45)
+                offTop = offTop + Max(VOffset_Url, VOffset_Navigator)
             Else
-                offTop = offTop + Max(45, 45) + VOffset_DirectButton ' Boutons externes a decaler
-                offTopnavig = offTopnavig + Max(45, 45)
+                offTop = offTop + Max(VOffset_Url, VOffset_Navigator) + VOffset_DirectButton ' Boutons externes a decaler
+                offTopnavig = offTopnavig + Max(VOffset_Url, VOffset_Navigator)
             End If
         End If
         If Not _ShowUrl And _ShowNavigator Then
             If Not _ShowButtonDirect Then
-                offTop = offTop + 45
+                offTop = offTop + VOffset_Navigator
             Else
-                offTop = offTop + Max(VOffset_DirectButton, 45)
+                offTop = offTop + Max(VOffset_DirectButton, VOffset_Navigator)
                 offTopnavig = offTopnavig + 0
             End If
         End If
         If _ShowUrl And Not _ShowNavigator Then
             If Not _ShowButtonDirect Then
-                offTop = offTop + 45
+                offTop = offTop + VOffset_Url
             Else
-                offTop = offTop + VOffset_DirectButton + 45
-                offTopnavig = offTopnavig + 45
+                offTop = offTop + VOffset_DirectButton + VOffset_Url
+                offTopnavig = offTopnavig + VOffset_Url
             End If
         End If
         ' With nothing shown above, the position comes from getOffTop, which hides the tab strip

@@ -366,8 +366,7 @@ Partial Public Class WebBrowserNet
             Dim size As New System.Drawing.Size(value, tabControl_webBrowsers.Size.Height)
             tabControl_webBrowsers.Size = size
             _BrowserTab_Width = size.Width
-            tabControl_webBrowsers.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-                            Or (System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)), System.Windows.Forms.AnchorStyles)
+            tabControl_webBrowsers.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
 
 
         End Set
@@ -394,8 +393,7 @@ Partial Public Class WebBrowserNet
                 Dim size As New System.Drawing.Size(value, Browser.Size.Height)
                 Browser.Size = size
                 _WebBrowser_Width = size.Width
-                Browser.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-                            Or (System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)), System.Windows.Forms.AnchorStyles)
+                Browser.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
             End If
         End Set
     End Property
@@ -417,8 +415,7 @@ Partial Public Class WebBrowserNet
                 Dim position As New System.Drawing.Point(value, Browser.Location.Y)
                 Browser.Location = position
                 _WebBrowser_PositionLeft = position.X
-                Browser.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-                            Or (System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)), System.Windows.Forms.AnchorStyles)
+                Browser.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
             End If
         End Set
     End Property
@@ -432,8 +429,7 @@ Partial Public Class WebBrowserNet
             Dim position As New System.Drawing.Point(tabControl_webBrowsers.Location.X, value)
             tabControl_webBrowsers.Location = position
             _BrowserTab_PositionTop = position.Y
-            tabControl_webBrowsers.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-                            Or (System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)), System.Windows.Forms.AnchorStyles)
+            tabControl_webBrowsers.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
 
 
         End Set
@@ -447,8 +443,7 @@ Partial Public Class WebBrowserNet
             Dim position As New System.Drawing.Point(value, tabControl_webBrowsers.Location.Y)
             tabControl_webBrowsers.Location = position
             _BrowserTab_PositionLeft = position.X
-            tabControl_webBrowsers.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-                            Or (System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)), System.Windows.Forms.AnchorStyles)
+            tabControl_webBrowsers.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
 
 
         End Set
@@ -475,22 +470,19 @@ Partial Public Class WebBrowserNet
                     ' location.
                     tabControl_webBrowsers.Location = New Point(_BrowserTab_PositionLeft + 2, tabControl_webBrowsers.Location.Y)
                     tabControl_webBrowsers.Size = New System.Drawing.Size(Me.Size.Width - 6, tabControl_webBrowsers.Size.Height)
-                    tabControl_webBrowsers.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-                                    Or (System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)), System.Windows.Forms.AnchorStyles)
+                    tabControl_webBrowsers.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
                     tabControl_webBrowsers.Appearance = TabAppearance.Normal
                 Case browserTabStyle.Button
                     tabControl_webBrowsers.Anchor = System.Windows.Forms.AnchorStyles.None
                     tabControl_webBrowsers.Location = New Point(_BrowserTab_PositionLeft, tabControl_webBrowsers.Location.Y)
                     tabControl_webBrowsers.Size = New System.Drawing.Size(Me.Size.Width, tabControl_webBrowsers.Size.Height)
-                    tabControl_webBrowsers.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-                                    Or (System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)), System.Windows.Forms.AnchorStyles)
+                    tabControl_webBrowsers.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
                     tabControl_webBrowsers.Appearance = TabAppearance.Buttons
                 Case browserTabStyle.FlatButton
                     tabControl_webBrowsers.Anchor = System.Windows.Forms.AnchorStyles.None
                     tabControl_webBrowsers.Location = New Point(_BrowserTab_PositionLeft, tabControl_webBrowsers.Location.Y)
                     tabControl_webBrowsers.Size = New System.Drawing.Size(Me.Size.Width, tabControl_webBrowsers.Size.Height)
-                    tabControl_webBrowsers.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-                                    Or (System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)), System.Windows.Forms.AnchorStyles)
+                    tabControl_webBrowsers.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
                     tabControl_webBrowsers.Appearance = TabAppearance.FlatButtons
                 ' Unknown styles fall back to the Normal appearance and width, but without the
                 ' 2-pixel shift.
@@ -498,8 +490,7 @@ Partial Public Class WebBrowserNet
                     tabControl_webBrowsers.Anchor = System.Windows.Forms.AnchorStyles.None
                     tabControl_webBrowsers.Location = New Point(_BrowserTab_PositionLeft, tabControl_webBrowsers.Location.Y)
                     tabControl_webBrowsers.Size = New System.Drawing.Size(Me.Size.Width - 6, tabControl_webBrowsers.Size.Height)
-                    tabControl_webBrowsers.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
-                                    Or (System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right)), System.Windows.Forms.AnchorStyles)
+                    tabControl_webBrowsers.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
                     tabControl_webBrowsers.Appearance = TabAppearance.Normal
             End Select
         End Set
