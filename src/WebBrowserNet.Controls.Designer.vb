@@ -47,6 +47,6 @@ Partial Class WebBrowserNet
     Public Event InvalidSiteConfiance As InvalidSiteConfianceEventHandler
     Public Event ClickFocus As ClickFocusEventHandler
     Public Event TaskUpdated As TaskUpdatedEventHandler
-    Public Event TaskDblClick As TaskUpdatedEventHandler
+    Public Event TaskDblClick As TaskDblClickEventHandler
     Public Event IsBusy As IsBusyEventHandler
 End Class
