@@ -88,7 +88,7 @@ Partial Public Class WebBrowserNet
 
         TheBrowser.Parent.Text = title
         TheBrowser.Document.Body.AttachEventHandler("ondblclick", New System.EventHandler(AddressOf Me.Document_DoubleClick))
-        TheBrowser.Document.Body.AttachEventHandler("onmouseup", New System.EventHandler(AddressOf Me.b))
+        TheBrowser.Document.Body.AttachEventHandler("onmouseup", New System.EventHandler(AddressOf Me.Document_MouseUpSelection))
         AddHandler TheBrowser.Document.Body.MouseUp, New HtmlElementEventHandler(AddressOf Me.Document_MouseUp)
         AddHandler TheBrowser.Document.Body.KeyPress, New HtmlElementEventHandler(AddressOf Me.Browser_KeyPress)
         AddHandler TheBrowser.Document.Body.KeyDown, New HtmlElementEventHandler(AddressOf Me.Browser_KeyDown)
@@ -118,29 +118,29 @@ Partial Public Class WebBrowserNet
     End Sub
 
     Private Function GetJSPath() As String
-        Dim retVal As Microsoft.Win32.RegistryKey = Nothing
-        Dim EmulVal As Microsoft.Win32.RegistryKey = Nothing
+        Dim CurrentUserKey As Microsoft.Win32.RegistryKey = Nothing
+        Dim ConfigKey As Microsoft.Win32.RegistryKey = Nothing
 
 
-        retVal = Microsoft.Win32.Registry.CurrentUser
+        CurrentUserKey = Microsoft.Win32.Registry.CurrentUser
 
         ' Opens the key with full control, so a user without write access gets no key, and an
         ' empty path is returned.
-        EmulVal = retVal.OpenSubKey("SOFTWARE\SnapShot\Config", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, System.Security.AccessControl.RegistryRights.FullControl)
+        ConfigKey = CurrentUserKey.OpenSubKey("SOFTWARE\SnapShot\Config", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, System.Security.AccessControl.RegistryRights.FullControl)
 
-        If EmulVal Is Nothing Then
+        If ConfigKey Is Nothing Then
             Return (String.Empty)
         End If
 
-        Dim rv As String = CStr(EmulVal.GetValue("jspath"))
-        EmulVal.Close()
+        Dim rv As String = CStr(ConfigKey.GetValue("jspath"))
+        ConfigKey.Close()
 
         Return (rv)
     End Function
 
     Private Sub InitVersionIE()
-        Dim retVal As Microsoft.Win32.RegistryKey = Nothing
-        Dim EmulVal As Microsoft.Win32.RegistryKey = Nothing
+        Dim CurrentUserKey As Microsoft.Win32.RegistryKey = Nothing
+        Dim EmulationKey As Microsoft.Win32.RegistryKey = Nothing
         Dim AskedVersion As String = "11"
         Dim BrVersion As String = ""
 
@@ -162,35 +162,35 @@ Partial Public Class WebBrowserNet
 
                 BrVersion = String.Format("V{0}", TheBrowser.Version.Major)
 
-                retVal = Microsoft.Win32.Registry.CurrentUser
+                CurrentUserKey = Microsoft.Win32.Registry.CurrentUser
 
                 ' Permission pour plusieurs utilisateurs dans les navigateurs
-                EmulVal = retVal.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, System.Security.AccessControl.RegistryRights.FullControl)
+                EmulationKey = CurrentUserKey.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, System.Security.AccessControl.RegistryRights.FullControl)
 
                 ' The per-user emulation key is created when missing, then reopened with write
                 ' access.
-                If EmulVal Is Nothing Then
-                    retVal.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree).Close()
-                    EmulVal = retVal.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, System.Security.AccessControl.RegistryRights.FullControl)
+                If EmulationKey Is Nothing Then
+                    CurrentUserKey.CreateSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree).Close()
+                    EmulationKey = CurrentUserKey.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, System.Security.AccessControl.RegistryRights.FullControl)
                 End If
 
-                If EmulVal IsNot Nothing Then
+                If EmulationKey IsNot Nothing Then
 
                     If _Emulation = emul.Auto Then
-                        Dim rv As Object = EmulVal.GetValue(String.Format("{0}.exe", CurProcess.ProcessName))
+                        Dim StoredValue As Object = EmulationKey.GetValue(String.Format("{0}.exe", CurProcess.ProcessName))
 
-                        If rv IsNot Nothing Then
-                            Dim rNb As Integer = rv.ToString().Length
+                        If StoredValue IsNot Nothing Then
+                            Dim StoredLength As Integer = StoredValue.ToString().Length
 
                             ' The stored value is reduced to its major version by length. For
                             ' example, 11001 gives "V11" and 9000 gives "V9". Any other length
                             ' keeps the default "11".
-                            If rNb = 5 Then
-                                AskedVersion = rv.ToString().Substring(0, 2)
+                            If StoredLength = 5 Then
+                                AskedVersion = StoredValue.ToString().Substring(0, 2)
                             End If
 
-                            If rNb = 4 Then
-                                AskedVersion = rv.ToString().Substring(0, 1)
+                            If StoredLength = 4 Then
+                                AskedVersion = StoredValue.ToString().Substring(0, 1)
                             End If
 
                             AskedVersion = String.Format("V{0}", AskedVersion)
@@ -199,7 +199,7 @@ Partial Public Class WebBrowserNet
                             ' version is replaced by the installed version's value.
                             If BrVersion <> AskedVersion Then
                                 If AllBrowserVersions.ContainsKey(BrVersion) Then
-                                    SetVersionInRegistry(EmulVal, CurProcess.ProcessName, AllBrowserVersions(BrVersion), BrVersion, "OK")
+                                    SetVersionInRegistry(EmulationKey, CurProcess.ProcessName, AllBrowserVersions(BrVersion), BrVersion, "OK")
                                 Else
                                     ' Le navigateur à sa propre version, on revient donc sur l'emulation auto.
                                     OnCheckEmulation(BrVersion, AskedVersion, "IMPOSSIBLE")
@@ -209,7 +209,7 @@ Partial Public Class WebBrowserNet
                             End If
                         Else
                             If AllBrowserVersions.ContainsKey(BrVersion) Then
-                                SetVersionInRegistry(EmulVal, CurProcess.ProcessName, AllBrowserVersions(BrVersion), BrVersion, "OK")
+                                SetVersionInRegistry(EmulationKey, CurProcess.ProcessName, AllBrowserVersions(BrVersion), BrVersion, "OK")
                             Else
                                 ' Le navigateur à sa propre version, on revient donc sur l'emulation auto.
                                 OnCheckEmulation(BrVersion, AskedVersion, "IMPOSSIBLE")
@@ -222,15 +222,15 @@ Partial Public Class WebBrowserNet
                             ' request above the installed version falls back to the installed
                             ' version and resets the mode to Auto.
                             If TheBrowser.Version.Major < _Emulation Then
-                                SetVersionInRegistry(EmulVal, CurProcess.ProcessName, AllBrowserVersions(BrVersion), BrVersion, "OK")
+                                SetVersionInRegistry(EmulationKey, CurProcess.ProcessName, AllBrowserVersions(BrVersion), BrVersion, "OK")
                                 _Emulation = emul.Auto
                             Else
-                                SetVersionInRegistry(EmulVal, CurProcess.ProcessName, AllBrowserVersions(_Emulation.ToString()), BrVersion, "OK")
+                                SetVersionInRegistry(EmulationKey, CurProcess.ProcessName, AllBrowserVersions(_Emulation.ToString()), BrVersion, "OK")
                             End If
                         Else
                             ' An emulation not listed in the table is replaced by the installed
                             ' version and the mode is reset to Auto.
-                            SetVersionInRegistry(EmulVal, CurProcess.ProcessName, AllBrowserVersions(BrVersion), BrVersion, "OK")
+                            SetVersionInRegistry(EmulationKey, CurProcess.ProcessName, AllBrowserVersions(BrVersion), BrVersion, "OK")
                             _Emulation = emul.Auto
                         End If
                     End If
@@ -243,7 +243,7 @@ Partial Public Class WebBrowserNet
         Catch ex As Exception
             Throw ex
         Finally
-            If EmulVal IsNot Nothing Then EmulVal.Close()
+            If EmulationKey IsNot Nothing Then EmulationKey.Close()
         End Try
 
     End Sub
@@ -278,8 +278,8 @@ Partial Public Class WebBrowserNet
         Bt_Right10.Click, Bt_Right9.Click, Bt_Right8.Click, Bt_Right7.Click, Bt_Right6.Click, Bt_Right5.Click, Bt_Right4.Click, Bt_Right3.Click, Bt_Right11.Click, Bt_Right12.Click,
         Bt_Right14.Click, Bt_Right15.Click, Bt_Right16.Click, Bt_Right17.Click, Bt_Right18.Click, Bt_Right19.Click, Button2.Click, Button3.Click
         Dim mybtn As Button = CType(sender, Button)
-        Dim IsComment As Boolean = False
-        Dim Pattern As String = ""
+        Dim Cancel As Boolean = False
+        Dim ValeurCapture As String = ""
         Dim BigRetMsg As String = ""
         ' The command comes from the clicked button's Tag.
         Dim TheCommand As String = CType(mybtn.Tag, String)
@@ -291,11 +291,11 @@ Partial Public Class WebBrowserNet
             If TheCommand = "CAPTURE" Then
                 ' CAPTURE copies first, then still goes through ButtonDirectClick under its own
                 ' name.
-                ButtonCommand("COPY", Pattern, BigRetMsg)
+                ButtonCommand("COPY", ValeurCapture, BigRetMsg)
             End If
 
             If TheCommand = "SELECTALL" Then
-                ButtonCommand(TheCommand, Pattern, BigRetMsg)
+                ButtonCommand(TheCommand, ValeurCapture, BigRetMsg)
             End If
 
             ' EDIT acts as a toggle: when the page is already editable it is sent as NOEDIT.
@@ -303,9 +303,9 @@ Partial Public Class WebBrowserNet
                 TheCommand = "NOEDIT"
             End If
 
-            Call OnButtonDirectClick(TheCommand, Pattern, IsComment, BigRetMsg)
+            Call OnButtonDirectClick(TheCommand, ValeurCapture, Cancel, BigRetMsg)
 
-            If IsComment = True Then
+            If Cancel = True Then
                 Return
             End If
 
@@ -314,14 +314,14 @@ Partial Public Class WebBrowserNet
             BigRetMsg = ex.Message
             ' On failure, ButtonDirectClick is called again with the exception message in
             ' BigRetMsg so the error is reported.
-            Call OnButtonDirectClick(TheCommand, Pattern, IsComment, BigRetMsg)
+            Call OnButtonDirectClick(TheCommand, ValeurCapture, Cancel, BigRetMsg)
 
             Return
         End Try
 
-        ' CAPTURE and SELECTALL were already executed above, and comment commands were handled by
-        ' ButtonDirectClick, so none of them is sent again.
-        If IsComment = True Or TheCommand = "CAPTURE" Or TheCommand = "SELECTALL" Then
+        ' CAPTURE and SELECTALL were already executed above, and a command the host cancelled in
+        ' ButtonDirectClick is not run.
+        If Cancel = True Or TheCommand = "CAPTURE" Or TheCommand = "SELECTALL" Then
             ' rien
         Else
             If TheCommand = "COMMENTS" Then
@@ -334,7 +334,7 @@ Partial Public Class WebBrowserNet
                     End If
                 End Using
             Else
-                ButtonCommand(TheCommand, Pattern, BigRetMsg)
+                ButtonCommand(TheCommand, ValeurCapture, BigRetMsg)
             End If
         End If
 
@@ -382,33 +382,33 @@ Partial Public Class WebBrowserNet
         End Get
         Set(value As Boolean)
             Dim Lab As String = ""
-            Dim EmulVal As Microsoft.Win32.RegistryKey = Nothing
-            Dim rv As Object
-            Dim retVal As Microsoft.Win32.RegistryKey = Nothing
+            Dim EmulationKey As Microsoft.Win32.RegistryKey = Nothing
+            Dim StoredValue As Object
+            Dim CurrentUserKey As Microsoft.Win32.RegistryKey = Nothing
             Dim TheBrowser As ExtendedWebBrowser = Nothing
-            Dim Pattern As String = ""
+            Dim BigRetMsg As String = ""
 
             ' Without a browser in the first tab the setter does nothing, and the label visibility
             ' stays as it was.
-            If GetBrowserInTab(Me.tabControl_webBrowsers.TabPages(0), TheBrowser, Pattern) = True Then
+            If GetBrowserInTab(Me.tabControl_webBrowsers.TabPages(0), TheBrowser, BigRetMsg) = True Then
                 Dim BrVersion As String = String.Format("V{0}", TheBrowser.Version.Major)
 
-                retVal = Microsoft.Win32.Registry.CurrentUser
+                CurrentUserKey = Microsoft.Win32.Registry.CurrentUser
 
-                EmulVal = retVal.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, System.Security.AccessControl.RegistryRights.FullControl)
+                EmulationKey = CurrentUserKey.OpenSubKey("SOFTWARE\Microsoft\Internet Explorer\MAIN\FeatureControl\FEATURE_BROWSER_EMULATION\", Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree, System.Security.AccessControl.RegistryRights.FullControl)
 
-                If EmulVal Is Nothing Then
+                If EmulationKey Is Nothing Then
                     ' The label shows "?????" when the emulation key is missing and stays empty
                     ' when this process has no value.
                     Lab = "?????"
                 Else
                     Dim CurProcess As System.Diagnostics.Process = System.Diagnostics.Process.GetCurrentProcess()
 
-                    rv = EmulVal.GetValue(String.Format("{0}.exe", CurProcess.ProcessName))
-                    EmulVal.Close()
+                    StoredValue = EmulationKey.GetValue(String.Format("{0}.exe", CurProcess.ProcessName))
+                    EmulationKey.Close()
 
-                    If rv IsNot Nothing Then
-                        Lab = rv.ToString()
+                    If StoredValue IsNot Nothing Then
+                        Lab = StoredValue.ToString()
                     End If
                 End If
 
@@ -453,13 +453,13 @@ Partial Public Class WebBrowserNet
 
     Private Sub TheBrowser_Navigating_1(sender As Object, e As System.Windows.Forms.WebBrowserNavigatingEventArgs)
         Call ToogleWaitLabel(True)
-        Dim ConverString As String = ""
+        Dim BigRetMsg As String = ""
 
         ' The trust check is skipped for HTML history entries. Anything else outside the trusted
         ' list is cancelled, and the cursor reset here because the page will never complete.
         If CType(sender, ExtendedWebBrowser).HistoryIsHTML = False Then
-            If siteConfiance.IsConfiance(e.Url.AbsoluteUri, ConverString, AddressOf Me.BuildUrl) = False Then
-                Me.OnInvalidSiteConfiance(ConverString)
+            If siteConfiance.IsConfiance(e.Url.AbsoluteUri, BigRetMsg, AddressOf Me.BuildUrl) = False Then
+                Me.OnInvalidSiteConfiance(BigRetMsg)
                 Me.Cursor = Cursors.Default
 
                 e.Cancel = True
@@ -728,14 +728,14 @@ Partial Public Class WebBrowserNet
     End Function
 
     Private Function GetCurrentBrowser(ByRef currentBrowser As ExtendedWebBrowser, ByRef BigRetMsg As String) As Boolean
-        Dim Ctrl As String = ""
+        Dim CallBackMsg As String = ""
 
 
-        If GetBrowserInTab(Me.tabControl_webBrowsers.SelectedTab, currentBrowser, Ctrl) = True Then
+        If GetBrowserInTab(Me.tabControl_webBrowsers.SelectedTab, currentBrowser, CallBackMsg) = True Then
             Return (True)
         End If
 
-        BigRetMsg = Ctrl
+        BigRetMsg = CallBackMsg
         Return (False)
     End Function
 
@@ -793,8 +793,6 @@ Partial Public Class WebBrowserNet
 
 
     Private Function RemoveAllRightTab() As Boolean
-        Dim Ctrl As String = ""
-
         If Me.tabControl_webBrowsers.TabPages.Count > 1 Then
             ' Runs from the end so the indexes not yet visited stay valid. Tab 0 is always kept.
             For idx As Integer = Me.tabControl_webBrowsers.TabPages.Count - 1 To 1 Step -1
@@ -806,10 +804,10 @@ Partial Public Class WebBrowserNet
     End Function
 
     Private Function GetGuidOnWebBrowser(ByVal tabIdx As Integer) As Guid
-        Dim Ctrl As String = ""
+        Dim BigRetMsg As String = ""
         Dim CurBrowser As ExtendedWebBrowser = Nothing
 
-        If GetBrowserInTab(tabIdx, CurBrowser, Ctrl, False) = True Then
+        If GetBrowserInTab(tabIdx, CurBrowser, BigRetMsg, False) = True Then
             Return (CurBrowser.UniqueGuid)
         End If
 

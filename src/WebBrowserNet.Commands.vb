@@ -77,10 +77,10 @@ Partial Public Class WebBrowserNet
                         BigRetmsg = "No Body in HTML"
                         Return False
                     End If
-                    Dim P1 As mshtml.IHTMLDocument2 = ActiveWebBrowser.Document.DomDocument
+                    Dim doc1 As mshtml.IHTMLDocument2 = ActiveWebBrowser.Document.DomDocument
                     ' Clears any selection before editing is turned off, so no highlighted range
                     ' is left in the read-only page.
-                    P1.execCommand("Unselect", False, Type.Missing)
+                    doc1.execCommand("Unselect", False, Type.Missing)
                     collBody(0).SetAttribute("contentEditable", "false")
                     ActiveWebBrowser.IsEditable = False
                     Bt_Right4.Enabled = False
@@ -181,9 +181,9 @@ Partial Public Class WebBrowserNet
 
                 Case "COPY"
                     ValeurRetour = ""
-                    Dim P1 As mshtml.IHTMLDocument2 = ActiveWebBrowser.Document.DomDocument
-                    Dim doc1 As mshtml.IHTMLSelectionObject = P1.selection
-                    Dim r1 As mshtml.IHTMLTxtRange = doc1.createRange()
+                    Dim doc1 As mshtml.IHTMLDocument2 = ActiveWebBrowser.Document.DomDocument
+                    Dim s1 As mshtml.IHTMLSelectionObject = doc1.selection
+                    Dim r1 As mshtml.IHTMLTxtRange = s1.createRange()
                     ' Returns the HTML of the current selection. The clipboard is not touched.
                     ValeurRetour = r1.htmlText
                     Return True
@@ -407,7 +407,7 @@ Partial Public Class WebBrowserNet
                 ' The script must return an XML string. Only direct children of the root named
                 ' "task" are read, and any other elements are skipped.
                 x = XElement.Parse(webBrowser.Document.InvokeScript("ReadAllData"))
-                Dim tache As New GanttData
+                Dim tache As GanttData
                 For Each item In x.Elements
 
                     If item.Name = "task" Then
@@ -426,8 +426,8 @@ Partial Public Class WebBrowserNet
                         tache.duration = item.Elements("duration").Value
                         tache.changed = item.Elements("changed").Value
                         ' Each entry is keyed by the task's focus value.
-                        Dim mystr As New CollInteropObjVB(tache.focus, tache)
-                        data.Add(mystr)
+                        Dim Entry As New CollInteropObjVB(tache.focus, tache)
+                        data.Add(Entry)
                     End If
                 Next
                 Return True
@@ -496,20 +496,20 @@ Partial Public Class WebBrowserNet
         TabTask.Add(New CollInteropObjVB("parent", objs.focus.parent))
 
         ' The task fields are copied into a typed GanttData before it is handed to TaskUpdated.
-        Dim TaskTask As New GanttData
-        TaskTask.id = objs.focus.id
-        TaskTask.text = objs.focus.text
-        TaskTask.start_date = objs.focus.start_date
-        TaskTask.end_date = objs.focus.end_date
-        TaskTask.duration = objs.focus.duration
-        TaskTask.progress = objs.focus.progress
-        TaskTask.open = objs.focus.open
-        TaskTask.focus = objs.focus.focus
-        TaskTask.parent = objs.focus.parent
+        Dim UpdatedTask As New GanttData
+        UpdatedTask.id = objs.focus.id
+        UpdatedTask.text = objs.focus.text
+        UpdatedTask.start_date = objs.focus.start_date
+        UpdatedTask.end_date = objs.focus.end_date
+        UpdatedTask.duration = objs.focus.duration
+        UpdatedTask.progress = objs.focus.progress
+        UpdatedTask.open = objs.focus.open
+        UpdatedTask.focus = objs.focus.focus
+        UpdatedTask.parent = objs.focus.parent
 
-        OnTaskUpdated(objs.context, TaskTask)
+        OnTaskUpdated(objs.context, UpdatedTask)
         ' ClickFocus receives the string form of the task, not the object.
-        OnClickFocus(objs.context, TaskTask.ToString)
+        OnClickFocus(objs.context, UpdatedTask.ToString)
 
     End Sub
 

@@ -431,14 +431,14 @@ Partial Public Class WebBrowserNet
             e.Cancel = True
             Exit Sub
         End Try
-        Dim SiteConf As Boolean
-        ' SiteConf is True when the address is not on the trusted list. Setting Cancel to it keeps
-        ' focus in the box after the message is shown.
-        SiteConf = (siteConfiance.IsConfiance(TheResultUrl, RetMsg, AddressOf BuildUrl) = False)
-        If SiteConf Then
+        Dim NotTrusted As Boolean
+        ' NotTrusted is True when the address is not on the trusted list. Setting Cancel to it
+        ' keeps focus in the box after the message is shown.
+        NotTrusted = (siteConfiance.IsConfiance(TheResultUrl, RetMsg, AddressOf BuildUrl) = False)
+        If NotTrusted Then
             OnInvalidSiteConfiance(RetMsg)
             Cursor = Cursors.Default
-            e.Cancel = SiteConf
+            e.Cancel = NotTrusted
         Else
             SetUrl(TheResultUrl, Me.tabControl_webBrowsers.SelectedIndex + 1, False, True)
             tb_Url.Text = TheResultUrl

@@ -73,7 +73,7 @@ Partial Public Class WebBrowserNet
     ''' <summary>
     ''' Body "onmouseup" handler: hands the host the page's current selection.
     ''' </summary>
-    Private Sub b(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Document_MouseUpSelection(ByVal sender As Object, ByVal e As System.EventArgs)
         Dim SelectedText As String = ""
         Dim BigRetMsg As String = ""
         ButtonCommand("COPY", SelectedText, BigRetMsg)

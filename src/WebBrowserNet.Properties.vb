@@ -374,10 +374,10 @@ Partial Public Class WebBrowserNet
     Property WebBrowser_Width As Integer
         Get
             Dim Browser As ExtendedWebBrowser = Nothing
-            Dim url As String = ""
+            Dim BigRetMsg As String = ""
             ' Only the browser in the first tab is measured or moved. Browsers in other tabs keep
             ' their own bounds.
-            If GetBrowserInTab(tabControl_webBrowsers.TabPages(0), Browser, url) Then
+            If GetBrowserInTab(tabControl_webBrowsers.TabPages(0), Browser, BigRetMsg) Then
                 Return Browser.Size.Width
             Else
                 ' -1 means the first tab holds no browser. The left-position getter returns -9999
@@ -387,8 +387,8 @@ Partial Public Class WebBrowserNet
         End Get
         Set(ByVal value As Integer)
             Dim Browser As ExtendedWebBrowser = Nothing
-            Dim url As String = ""
-            If GetBrowserInTab(tabControl_webBrowsers.TabPages(0), Browser, url) Then
+            Dim BigRetMsg As String = ""
+            If GetBrowserInTab(tabControl_webBrowsers.TabPages(0), Browser, BigRetMsg) Then
                 Browser.Anchor = System.Windows.Forms.AnchorStyles.None
                 Dim size As New System.Drawing.Size(value, Browser.Size.Height)
                 Browser.Size = size
@@ -400,8 +400,8 @@ Partial Public Class WebBrowserNet
     Property WebBrowser_PositionLeft As Integer
         Get
             Dim Browser As ExtendedWebBrowser = Nothing
-            Dim url As String = ""
-            If GetBrowserInTab(tabControl_webBrowsers.TabPages(0), Browser, url) Then
+            Dim BigRetMsg As String = ""
+            If GetBrowserInTab(tabControl_webBrowsers.TabPages(0), Browser, BigRetMsg) Then
                 Return Browser.Location.X
             Else
                 Return -9999
@@ -409,8 +409,8 @@ Partial Public Class WebBrowserNet
         End Get
         Set(ByVal value As Integer)
             Dim Browser As ExtendedWebBrowser = Nothing
-            Dim url As String = ""
-            If GetBrowserInTab(tabControl_webBrowsers.TabPages(0), Browser, url) Then
+            Dim BigRetMsg As String = ""
+            If GetBrowserInTab(tabControl_webBrowsers.TabPages(0), Browser, BigRetMsg) Then
                 Browser.Anchor = System.Windows.Forms.AnchorStyles.None
                 Dim position As New System.Drawing.Point(value, Browser.Location.Y)
                 Browser.Location = position

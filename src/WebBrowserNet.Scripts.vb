@@ -46,14 +46,14 @@ Partial Public Class WebBrowserNet
     End Function
 
     Public Function AddGlobalVarOnScript(varName As String, valeur As String) As Boolean
-        Dim Script As String = ""
+        Dim ErrMsg As String = ""
         Dim Separator As String = "#"
         Dim sep As String() = {Separator}
-        Dim _ScriptStr = [String].Format("var {0} = {1};", varName, valeur)
-        Dim args As String() = _ScriptStr.Split(sep, StringSplitOptions.RemoveEmptyEntries)
+        Dim ScriptStr = [String].Format("var {0} = {1};", varName, valeur)
+        Dim args As String() = ScriptStr.Split(sep, StringSplitOptions.RemoveEmptyEntries)
         Dim CurrentBrowser As ExtendedWebBrowser = Nothing
 
-        If GetCurrentBrowser(CurrentBrowser, Script) Then
+        If GetCurrentBrowser(CurrentBrowser, ErrMsg) Then
             Dim objDoc As System.Windows.Forms.HtmlDocument = CurrentBrowser.Document
             If IsNothing(objDoc) Then
                 Return False
@@ -68,14 +68,14 @@ Partial Public Class WebBrowserNet
 
     Public Function RunScript(functionName As String, value As String, ByRef returnvalue As String, ByRef BigRetMsg As String) As Boolean
         Dim CurrentBrowser As ExtendedWebBrowser = Nothing
-        Dim Script As String = ""
+        Dim ErrMsg As String = ""
         Dim Separator As String = "#"
         Dim CheckExistence As Boolean
 
         Dim sep As String() = {Separator}
-        Dim _ScriptStr As String = [String].Format("var testexist = function(){{if (typeof({0}) == 'function') {{return true;}} else {{return false;}}}}; testexist();", functionName)
-        Dim args2 As String() = _ScriptStr.Split(sep, StringSplitOptions.RemoveEmptyEntries)
-        If GetCurrentBrowser(CurrentBrowser, Script) Then
+        Dim ScriptStr As String = [String].Format("var testexist = function(){{if (typeof({0}) == 'function') {{return true;}} else {{return false;}}}}; testexist();", functionName)
+        Dim args2 As String() = ScriptStr.Split(sep, StringSplitOptions.RemoveEmptyEntries)
+        If GetCurrentBrowser(CurrentBrowser, ErrMsg) Then
             Try
                 Dim objDoc As System.Windows.Forms.HtmlDocument = CurrentBrowser.Document
                 If IsNothing(objDoc) Then
@@ -97,15 +97,15 @@ Partial Public Class WebBrowserNet
                 Return False
             End Try
         End If
-        BigRetMsg = [String].Format("RunScript GetCurrentBrowser Error {0}", Script)
+        BigRetMsg = [String].Format("RunScript GetCurrentBrowser Error {0}", ErrMsg)
         Return False
     End Function
 
     Public Function ScriptExist(idScript As String, ByRef BigRetMsg As String) As Boolean
         Try
             Dim CurrentBrowser As ExtendedWebBrowser = Nothing
-            Dim Script As String = ""
-            If GetCurrentBrowser(CurrentBrowser, Script) Then
+            Dim ErrMsg As String = ""
+            If GetCurrentBrowser(CurrentBrowser, ErrMsg) Then
 
                 If IsNothing(CurrentBrowser.Document) Then
                     BigRetMsg = "No document Loaded"
@@ -139,7 +139,7 @@ Partial Public Class WebBrowserNet
                 Return False
 
             Else
-                BigRetMsg = Script
+                BigRetMsg = ErrMsg
                 Return False
             End If
         Catch ex As Exception
@@ -156,9 +156,9 @@ Partial Public Class WebBrowserNet
         Try
 
             Dim CurrentBrowser As ExtendedWebBrowser = Nothing
-            Dim Script As String = ""
+            Dim ErrMsg As String = ""
 
-            If GetCurrentBrowser(CurrentBrowser, Script) Then
+            If GetCurrentBrowser(CurrentBrowser, ErrMsg) Then
 
                 If IsNothing(CurrentBrowser.Document) Then
                     BigRetMsg = "No document Loaded"
@@ -180,7 +180,7 @@ Partial Public Class WebBrowserNet
                 End If
                 Dim HTMLHead As IHTMLElement = DirectCast(head, IHTMLElement)
 
-                If Not ScriptExist("jquery_1_11_3.min.js", Script) Then
+                If Not ScriptExist("jquery_1_11_3.min.js", ErrMsg) Then
                     Dim jScript = doc.createElement("script")
                     Dim pathjs = GetJSPath()
                     If Not [String].IsNullOrEmpty(pathjs) Then
@@ -197,16 +197,16 @@ Partial Public Class WebBrowserNet
                     System.Threading.Thread.Sleep(500)
                     Return True
                 Else
-                    If [String].IsNullOrEmpty(Script) Then
+                    If [String].IsNullOrEmpty(ErrMsg) Then
                         Return True
                     Else
-                        BigRetMsg = Script
+                        BigRetMsg = ErrMsg
                         Return False
                     End If
                 End If
             Else
 
-                BigRetMsg = Script
+                BigRetMsg = ErrMsg
                 Return False
             End If
         Catch ex As Exception
