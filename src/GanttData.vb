@@ -176,9 +176,7 @@ Public Class GanttData
     Public Overrides Function ToString() As String
         ' Fields are joined as name/\value pairs separated by "||". Dates and numbers use
         ' current-culture formatting, and open reads True or False.
-        Dim tmp As String = String.Format("id/\{0}||text/\{1}||start_date/\{2}||end_date/\{3}||duration/\{4}||progress/\{5}||open/\{6}||focus/\{7}||parent/\{8}||changed/\{9}",
-                                          _id, _text, _start_date, _end_date, _duration, _progress, _open, _focus, _parent, _changed)
-
-        Return tmp
+        Return String.Format("id/\{0}||text/\{1}||start_date/\{2}||end_date/\{3}||duration/\{4}||progress/\{5}||open/\{6}||focus/\{7}||parent/\{8}||changed/\{9}",
+                             _id, _text, _start_date, _end_date, _duration, _progress, _open, _focus, _parent, _changed)
     End Function
 End Class
